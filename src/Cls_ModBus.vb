@@ -430,6 +430,14 @@ Public Class Cls_ModBus : Implements IDisposable
 
 
     ''' <summary>
+    ''' Any valid response from the device; Output waits for this after its ReadCoils.
+    ''' </summary>
+    Private Sub MODBUS_OBJ_ResponseData(ByVal FunctionCode As Byte) Handles MODBUS_OBJ.ResponseData
+        m_BlnResponse_1 = True
+    End Sub
+
+
+    ''' <summary>
     ''' StrHEX sets one relay per bit across 16 coils, and "0000" turns all off. Does nothing and
     ''' returns False unless m_blnInit is True.
     ''' </summary>

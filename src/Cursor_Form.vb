@@ -1,6 +1,9 @@
 Public Class Cursor_Form
 
-
+    Private Sub Cursor_Form_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' The layout puts a docked tab area back at once, so it is undocked to be moved.
+        FrmMain.Tabs.Dock = DockStyle.None
+    End Sub
 
     ''' <summary>
     ''' Each click moves FrmMain's Tabs 25 pixels up. Top is measured downward, so subtracting

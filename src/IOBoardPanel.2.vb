@@ -20,7 +20,7 @@ Partial Public Class IOBoardPanel
             ' once SoftReset has returned.
             btnSoftReset.Enabled = False
             '´¯ú'SoftReset the board
-            FrmMain.M_IOBoard.SoftReset(Board())
+            FrmMain.M_IOBoard.SoftReset(Board)
             'Clear all channels' bias
             For c = 0 To UBound(m_cbChannelBias)
                 m_cbChannelBias(c).Text = "No"
