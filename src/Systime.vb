@@ -13,6 +13,8 @@ Public Module Systime
     End Function
 
     Public Sub Pause(ByVal Wait As Integer)
+        ' Waits on the UI thread still let the window take clicks and the boards' replies.
+        Application.DoEvents()
         Threading.Thread.Sleep(Wait)
     End Sub
 

@@ -2,7 +2,7 @@
 ' (stubs/Libraries/KeithleyMeter.vb, whose header lists the commands) drives. A UdpClient on each
 ' meter's RemotePort answers every datagram with one reply from the meter's own state: a query its
 ' value, another command "OK", a bad one "ERROR" with its error queued for SYST:ERR?.
-' Slot 1 holds a 40-channel mux card, slot 2 a 4-bank airbag card. Reading of channel cnn: DC volts
+' Slots 1 and 2 each hold a 40-channel mux card with 4 airbag banks. Reading of channel cnn: DC volts
 ' nn/10, 4-wire ohms 100*nn, 2-wire ohms 100*nn + 0.5 (leads); above 1.2 * a fixed range it is the
 ' overflow 9.9E+37; NPLC 0.1/1/10 give 4/5/6 decimals. Airbag: volts = mA/1000 * bank ohms
 ' (2, 2.5, 3, 3.5), shunt 0.1 ohm. Relay counts grow as relays close: READ? closes each scanned
@@ -18,10 +18,14 @@ Public Module MeterStandIn
 
     Public Sub Start(ByVal devs As List(Of KMeterDev))
         For Each dev As KMeterDev In devs
-            Dim m As New Meter With {.Port = dev.IP.RemotePort}
-            Dim udp As New UdpClient(New IPEndPoint(System.Net.IPAddress.Loopback, dev.IP.RemotePort))
-            Dim t As New Threading.Thread(Sub() Serve(udp, m)) With {.IsBackground = True}
-            t.Start()
+            Try
+                Dim m As New Meter With {.Port = dev.IP.RemotePort}
+                Dim udp As New UdpClient(New IPEndPoint(System.Net.IPAddress.Loopback, dev.IP.RemotePort))
+                Dim t As New Threading.Thread(Sub() Serve(udp, m)) With {.IsBackground = True}
+                t.Start()
+            Catch ex As SocketException
+                Console.Error.WriteLine("Meter stand-in on port " & dev.IP.RemotePort & ": " & ex.Message)
+            End Try
         Next
     End Sub
 
@@ -40,7 +44,7 @@ Public Module MeterStandIn
 
     Private Class Meter
         Public Port As Integer
-        Private ReadOnly Cards() As String = {"MUX40 40-channel multiplexer", "AIRBAG4 M33 4-bank airbag card"}
+        Private ReadOnly Cards() As String = {"MUX40 40-channel multiplexer, 4 airbag banks", "MUX40 40-channel multiplexer, 4 airbag banks"}
         Private ReadOnly Errors As New Queue(Of String)
         Private ReadOnly Relays() As Dictionary(Of String, Integer) = {New Dictionary(Of String, Integer), New Dictionary(Of String, Integer)}
         Private Func As String = "VOLT:DC"
@@ -50,11 +54,13 @@ Public Module MeterStandIn
         Private mA As Double
 
         Public Sub New()
-            For nn As Integer = 1 To 40
-                Relays(0).Add((100 + nn).ToString, 0)
-            Next
-            For Each strRelay As String In {"B1", "B2", "B3", "B4", "SHUNT", "SOURCE"}
-                Relays(1).Add(strRelay, 0)
+            For nCard As Integer = 0 To 1
+                For nn As Integer = 1 To 40
+                    Relays(nCard).Add((100 * (nCard + 1) + nn).ToString, 0)
+                Next
+                For Each strRelay As String In {"B1", "B2", "B3", "B4", "SHUNT", "SOURCE"}
+                    Relays(nCard).Add(strRelay, 0)
+                Next
             Next
         End Sub
 
@@ -129,9 +135,7 @@ Public Module MeterStandIn
         End Function
 
         Private Function AirbagCard(ByVal strArg As String) As Integer
-            Dim nCard As Integer = CardIndex(strArg)
-            If Not Cards(nCard).StartsWith("AIRBAG") Then Fail("-221,""Settings conflict""")
-            Return nCard
+            Return CardIndex(strArg)
         End Function
 
         ' "(@101,105:110)" to its channels, all on mux cards.
@@ -141,7 +145,6 @@ Public Module MeterStandIn
                 Dim strEnds() As String = strItem.Split(":"c)
                 Dim nLow As Integer = Integer.Parse(strEnds(0)), nHigh As Integer = Integer.Parse(strEnds(strEnds.Length - 1))
                 If strEnds.Length > 2 OrElse nLow > nHigh OrElse nLow \ 100 <> nHigh \ 100 OrElse nLow \ 100 < 1 OrElse nLow \ 100 > Cards.Length OrElse nLow Mod 100 < 1 OrElse nHigh Mod 100 > 40 Then Fail("-222,""Data out of range""")
-                If Not Cards(nLow \ 100 - 1).StartsWith("MUX") Then Fail("-221,""Settings conflict""")
                 For nCh As Integer = nLow To nHigh
                     lstChannels.Add(nCh)
                 Next
