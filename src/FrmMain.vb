@@ -86,6 +86,9 @@ Public Class FrmMain
             End If
 
             'Reset Tab Settings
+            ' The focus leaves the pages first: removing the page that holds it moves the focus
+            ' to a tab that is already gone, which throws under Mono.
+            Tabs.Focus()
             Tabs.Controls.Clear()
 
             'Stop Listeners

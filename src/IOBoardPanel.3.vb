@@ -516,7 +516,8 @@ Partial Public Class IOBoardPanel
             ' the dialog returns OK; Cancel leaves both unchanged.
             If (calIOBoard.ShowDialog() = Windows.Forms.DialogResult.OK) Then        'Call the form
                 myCalis = calIOBoard.IO_Settings      'Save the new calibration values
-                FrmMain.myApp.Devices.IOBoards(Board).IOBoard_Calibration = myCalis
+                FrmMain.myApp.Devices.IOBoards(Board - 1).IOBoard_Calibration = myCalis
+                LoadCalibration()
             End If
             RemoveHandler ioB.MsgReceived, AddressOf calIOBoard.CALIOBoard_MsgReceived
         Catch ex As Exception

@@ -99,4 +99,139 @@ Partial Public Class IOBoardPanel
     ''' holds at least one item.
     ''' </summary>
     Private FDCanIndex As Integer
+
+#Region "Constructor, LoadBoard and ForwardMessage"
+    Public Sub New()
+        InitializeComponent()
+        m_txtVChannel = ControlArrayUtils.GetControlArray(Me, "txtChannel")
+        m_txtDiagnostic = ControlArrayUtils.GetControlArray(Me, "txtDgnst")
+        m_cbChannelBias = ControlArrayUtils.GetControlArray(Me, "cboBias")
+        ThreadSafeForwardMsg = New ForwardMsg(AddressOf ForwardMessage)
+        resendPacket = New Byte(2)() {}
+        CanList = New List(Of Can_Msg)
+        FDCanList = New List(Of Can_Msg)
+    End Sub
+
+    ''' <summary>
+    ''' Ties the panel to board index + 1 (boards are 1-based in IOBoard2) and takes its calibration.
+    ''' </summary>
+    Public Sub LoadBoard(ByVal index As Integer, ByVal dev As IOBoardDev)
+        Try
+            Board = index + 1
+            ioB = FrmMain.M_IOBoard
+            myCalis = dev.IOBoard_Calibration
+            LoadCalibration()
+        Catch ex As Exception
+            LogIOError(Nothing, "[IOBoardPanel LoadBoard] Error: " & ex.Message, False)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Copies the 32 channel scale factors and offsets out of myCalis.
+    ''' </summary>
+    Private Sub LoadCalibration()
+        fScaleFactor = New Single(31) {}
+        sOffset = New Short(31) {}
+        For i As Integer = 0 To 31
+            fScaleFactor(i) = myCalis.Voltages.Channel(i).ScaleFactor
+            sOffset(i) = myCalis.Voltages.Channel(i).Offset
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Shows a board message. Called from the UDP receive thread, it re-enters on the UI thread.
+    ''' </summary>
+    Public Sub ForwardMessage(ByVal Type As MsgType, ByVal StrData As String)
+        If (Me.IsDisposed) Then Exit Sub
+        If Me.InvokeRequired Then
+            Me.Invoke(ThreadSafeForwardMsg, New Object() {Type, StrData})
+            Exit Sub
+        End If
+        Try
+            Select Case Type
+                Case MsgType.VoltRead
+                    ' Channel n is two characters at 2n + 8: 0-31 the inputs, 32-41 the diagnostics.
+                    Dim raw As Integer
+                    For n As Integer = 0 To m_txtVChannel.Length - 1
+                        raw = Asc2Short(Mid(StrData, 2 * n + 8, 2))
+                        If rbEng.Checked Then
+                            m_txtVChannel(n).Text = ((raw - sOffset(n)) * fScaleFactor(n)).ToString("0.000")
+                        Else
+                            m_txtVChannel(n).Text = raw.ToString()
+                        End If
+                    Next
+                    For n As Integer = 0 To m_txtDiagnostic.Length - 1
+                        raw = Asc2Short(Mid(StrData, 2 * (n + 32) + 8, 2))
+                        ' Only the sink (8) and source (9) currents have a calibration.
+                        If rbEng.Checked AndAlso n >= 8 Then
+                            With If(n = 8, myCalis.ScaleFactor.sink_current, myCalis.ScaleFactor.source_current)
+                                m_txtDiagnostic(n).Text = ((raw - .Offset) * .scale).ToString("0.000")
+                            End With
+                        Else
+                            m_txtDiagnostic(n).Text = raw.ToString()
+                        End If
+                    Next
+                Case MsgType.CanMsg
+                    ParseCan(StrData)
+                Case MsgType.FDCanMsg
+                    ParseFDCan(StrData)
+                Case MsgType.TriggerFlag
+                    ProcessTriggerFlag(StrData)
+                Case MsgType.Version
+                    lblVersion.Text = StrData
+                Case Else
+                    LogIOEvent(StrData, Type.ToString() & ": " & Utils.Utils.DisplayHexString(StrData, True))
+            End Select
+        Catch ex As Exception
+            LogIOError(Nothing, "[IOBoardPanel ForwardMessage] Error: " & ex.Message, False)
+        End Try
+    End Sub
+#End Region
+
+#Region "Raw packet and voltage request"
+    '--------------------- BTN SEND (raw packet) --------------------------
+    Private Sub BtnSend_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSend.Click
+        Try
+            ' To, From, Seq and the two size bytes are one hex byte each, then the data bytes.
+            Dim nData As Integer = txtSend.Text.Length \ 2
+            Dim packet(4 + nData) As Byte
+            packet(0) = Convert.ToByte(txtTo.Text, 16)
+            packet(1) = Convert.ToByte(txtFrom.Text, 16)
+            packet(2) = Convert.ToByte(txtSeqNum.Text, 16)
+            packet(3) = Convert.ToByte(txtDSByte1.Text, 16)
+            packet(4) = Convert.ToByte(txtDSByte2.Text, 16)
+            For i As Integer = 0 To nData - 1
+                packet(5 + i) = Convert.ToByte(txtSend.Text.Substring(2 * i, 2), 16)
+            Next
+            UDPcommunications.SendPacket(Board, packet)
+
+            ' Keep the last three packets, newest first (Resend 1).
+            resendPacket(2) = resendPacket(1)
+            resendPacket(1) = resendPacket(0)
+            resendPacket(0) = packet
+            Dim lbls() As Label = {lblResend1, lblResend2, lblResend3}
+            Dim btns() As Button = {btnResend1, btnResend2, btnResend3}
+            For i As Integer = 0 To 2
+                btns(i).Enabled = resendPacket(i) IsNot Nothing
+                If resendPacket(i) IsNot Nothing Then lbls(i).Text = BitConverter.ToString(resendPacket(i))
+            Next
+        Catch ex As Exception
+            LogIOError(Nothing, "[IOBoardPanel BtnSend_Click] : Error trying to send the packet: " & ex.Message, False)
+        End Try
+    End Sub
+
+    '--------------------- BTN Voltage Request --------------------------
+    Private Sub BtnVoltageRequest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnVoltageRequest.Click
+        Try
+            ' Readings repeat at the rate until Stop Voltage, which enables this button again.
+            If (Not FrmMain.M_IOBoard.RequestVoltage(Board, CShort(cboSlotID.Text), CShort(nudVoltRate.Value))) Then
+                EchoResend(Board)
+            End If
+            btnVoltageRequest.Enabled = False
+            btnStopVolt.Enabled = True
+        Catch ex As Exception
+            LogIOError(Nothing, "[IOBoardPanel BtnVoltageRequest_Click] : Error in trying to request Voltage: " & ex.Message, False)
+        End Try
+    End Sub
+#End Region
 End Class
