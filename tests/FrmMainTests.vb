@@ -89,11 +89,16 @@ Public Class FrmMainTests
     Public Sub ExitKeepsThePathStopsTheLinkAndWritesTheLog()
         UI.Run(Sub()
                    Dim frm As FrmMain = UI.Loaded()
+                   frm.Tabs.SelectedIndex = 1
+                   DirectCast(frm.Tabs.TabPages(1).Controls(0), IOBoardPanel).btnGetVoltage.Focus()
                    Dim kept As String = Path.Combine(Path.GetTempPath(), "kept.xml")
+                   Dim ioLog As String = Path.Combine(Application.StartupPath, "IOBoard2_Log.txt")
+                   File.Delete(ioLog)
                    frm.txtFileName.Text = kept
                    frm.ExitToolStripMenuItem.PerformClick()
                    Assert.True(frm.IsDisposed)
                    Assert.Equal(kept, Registry.LocalMachine.OpenSubKey(RegKey).GetValue("XML Path"))
+                   Assert.True(File.Exists(ioLog))
                    ' The boards' local port is free again once the UDP listener stopped.
                    Using port As New Net.Sockets.UdpClient(5001)
                    End Using
