@@ -1,8 +1,3 @@
-Imports IOBoard2
-Imports OBDELIA_XML_Parser.OBDELIAApplication
-Imports KeithleyMeter
-Imports WSMBT
-
 Partial Class IOBoardPanel
     Inherits System.Windows.Forms.UserControl
 
