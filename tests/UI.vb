@@ -68,6 +68,8 @@ Public Module UI
         If newStart Then CalvaVan.My.MyProject.Forms.FrmMain.Close()
         Dim frm As FrmMain = CalvaVan.My.MyProject.Forms.FrmMain
         If Not frm.Visible Then frm.Show()
+        ' A button on a page that isn't shown ignores PerformClick.
+        frm.Tabs.SelectedIndex = 0
         Return frm
     End Function
 

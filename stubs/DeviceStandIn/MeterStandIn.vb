@@ -44,7 +44,7 @@ Public Module MeterStandIn
 
     Private Class Meter
         Public Port As Integer
-        Private ReadOnly Cards() As String = {"MUX40 40-channel multiplexer, 4 airbag banks", "MUX40 40-channel multiplexer, 4 airbag banks"}
+        Private ReadOnly Cards() As String = {"MUX40 40-channel multiplexer with 4 airbag banks", "MUX40 40-channel multiplexer with 4 airbag banks"}
         Private ReadOnly Errors As New Queue(Of String)
         Private ReadOnly Relays() As Dictionary(Of String, Integer) = {New Dictionary(Of String, Integer), New Dictionary(Of String, Integer)}
         Private Func As String = "VOLT:DC"
