@@ -398,7 +398,7 @@ Partial Public Class IOBoardPanel
                 ' The raw limit must fit in 16 bits. Anything above 65535 is logged and nothing is
                 ' sent, including the source limit.
                 If (input_sink > 65535) Then
-                    LogIOError("[IOBoardPanel BtnCurrentLimites] The Sink Current value input is to high", False, False)
+                    LogIOError(Nothing, "[IOBoardPanel BtnCurrentLimites] The Sink Current value input is to high", False)
                     Exit Sub
                 End If
 
@@ -406,7 +406,7 @@ Partial Public Class IOBoardPanel
                 input_source += .ScaleFactor.source_current.Offset
 
                 If (input_source > 65535) Then
-                    LogIOError("[IOBoardPanel BtnCurrentLimites] The Source Current value input is to high", False, False)
+                    LogIOError(Nothing, "[IOBoardPanel BtnCurrentLimites] The Source Current value input is to high", False)
                     Exit Sub
                 End If
 
@@ -550,8 +550,8 @@ Partial Public Class IOBoardPanel
                     TextLine = String.Format("TxRx{0}ID{1}TimeStamp{2}Data{3}Status", ControlChars.Tab, ControlChars.Tab, Space(15), Space(20))
                     objWriter.WriteLine(TextLine)
                     objWriter.WriteLine("")
-                    ' Each item must have at least five columns (text plus sub-items 1 to 4). A
-                    ' shorter item throws, and the Catch logs it.
+                    ' Each item has the text plus sub-items 1 to 3; TX rows have no status
+                    ' column (sub-item 4) and are saved with an empty status.
                     For Each canLog As ListViewItem In sourceList.Items
                         canID = String.Empty      'Clean the variables
                         trxid = String.Empty
@@ -563,7 +563,7 @@ Partial Public Class IOBoardPanel
                         If (Not String.IsNullOrEmpty(canLog.SubItems(1).Text)) Then trxid = canLog.SubItems(1).Text
                         If (Not String.IsNullOrEmpty(canLog.SubItems(2).Text)) Then timeStamp = canLog.SubItems(2).Text
                         If (Not String.IsNullOrEmpty(canLog.SubItems(3).Text)) Then dataBytes = canLog.SubItems(3).Text
-                        If (Not String.IsNullOrEmpty(canLog.SubItems(4).Text)) Then canStatus = canLog.SubItems(4).Text
+                        If (canLog.SubItems.Count > 4 AndAlso Not String.IsNullOrEmpty(canLog.SubItems(4).Text)) Then canStatus = canLog.SubItems(4).Text
 
                         ' Columns are separated by tabs, one line per list item, in list order.
                         Dim line As String = canID & ControlChars.Tab & trxid & ControlChars.Tab & _
