@@ -34,7 +34,7 @@ Partial Public Class IOBoardPanel
             FDCanIndex = -1    'Reset CAN index
             btnFDCANBack.Enabled = False
             btnFDCANForward.Enabled = False
-            btnClearCANMsg.Enabled = False
+            btnFDCANClear.Enabled = False
             btnFDCANSend.Enabled = False
             lbFDCANMsg.Items.Clear()
         Catch ex As Exception

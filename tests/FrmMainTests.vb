@@ -89,11 +89,12 @@ Public Class FrmMainTests
     Public Sub ExitKeepsThePathStopsTheLinkAndWritesTheLog()
         UI.Run(Sub()
                    Dim frm As FrmMain = UI.Loaded()
+                   Dim ioLog As String = Path.Combine(Application.StartupPath, "IOBoard2_Log.txt")
+                   File.Delete(ioLog)
+                   frm.btnXMLInit.PerformClick()
                    frm.Tabs.SelectedIndex = 1
                    DirectCast(frm.Tabs.TabPages(1).Controls(0), IOBoardPanel).btnGetVoltage.Focus()
                    Dim kept As String = Path.Combine(Path.GetTempPath(), "kept.xml")
-                   Dim ioLog As String = Path.Combine(Application.StartupPath, "IOBoard2_Log.txt")
-                   File.Delete(ioLog)
                    frm.txtFileName.Text = kept
                    frm.ExitToolStripMenuItem.PerformClick()
                    Assert.True(frm.IsDisposed)
