@@ -706,6 +706,8 @@ Partial Public Class IOBoardPanel
                 btnFDCANBack.Enabled = FDCanList.Count > 1
                 btnFDCANClear.Enabled = True
             End If
+            ' A dialog is not disposed by closing it; under Mono its finalizer would throw.
+            getfdcanMsg.Dispose()
 
         Catch ex As Exception
             LogIOError(Nothing, _

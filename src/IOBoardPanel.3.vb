@@ -520,6 +520,7 @@ Partial Public Class IOBoardPanel
                 LoadCalibration()
             End If
             RemoveHandler ioB.MsgReceived, AddressOf calIOBoard.CALIOBoard_MsgReceived
+            calIOBoard.Dispose()
         Catch ex As Exception
             LogIOError(Nothing, "[IOBoardPanel BtnCalibrateIOBoard] : Error trying to calibrate the IO board: " & ex.Message, False)
         End Try

@@ -245,6 +245,7 @@ Partial Public Class IOBoardPanel
     Private Sub ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miViewList.Click
         Dim f = New ViewList(Lvmffdlist)
         f.ShowDialog()
+        f.Dispose()
     End Sub
 
     Private Sub Chk8Channel_CheckedChanged(sender As Object, e As EventArgs) Handles chk8Channel.CheckedChanged
