@@ -5,7 +5,6 @@
 Public Class ModBusPanel
     Private m_ModBus As Cls_ModBus
     Private m_Dev As OBDELIA_XML_Parser.OBDELIAApplication.ModbusDev
-    Private m_Index As Integer
     Private m_strStatus As String
 
     Private ReadOnly Property IsVoltage() As Boolean
@@ -19,7 +18,6 @@ Public Class ModBusPanel
     ''' </summary>
     Public Sub LoadDev(ByVal index As Integer, ByVal dev As OBDELIA_XML_Parser.OBDELIAApplication.ModbusDev)
         Try
-            m_Index = index
             m_Dev = dev
             lvInputs.Items.Clear()
             If IsVoltage Then

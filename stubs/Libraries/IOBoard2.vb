@@ -127,11 +127,6 @@ Namespace IOBoard2
             Return New String(b.Skip(start).Select(Function(x) ChrW(x)).ToArray())
         End Function
 
-        Friend Function StrBytes(ByVal s As String) As Byte()
-            If s Is Nothing Then Return New Byte() {}
-            Return s.Select(Function(c) CByte(AscW(c) And &HFF)).ToArray()
-        End Function
-
         Friend Function HexToBytes(ByVal hex As String) As Byte()
             hex = If(hex, "").Replace(" ", "").Replace("-", "")
             Dim r As New List(Of Byte)
@@ -690,7 +685,7 @@ Namespace IOBoard2
             Return Cmd(BoardID, BoardCmd.Trailer, If(blnOn, 1, 0))
         End Function
         Public Function SetupTrigger(ByVal BoardID As Integer, ByVal Channel As Byte, ByVal Number As Byte, ByVal TriggerType As Byte, ByVal strData As String) As Boolean
-            Return Cmd(BoardID, BoardCmd.Trigger, Channel, Number, TriggerType, StrBytes(strData))
+            Return Cmd(BoardID, BoardCmd.Trigger, Channel, Number, TriggerType, GetBytesFromString(strData))
         End Function
         Public Function PulseWave(ByVal BoardID As Integer, ByVal Channel As Short, ByVal Bias As Integer, ByVal DutyCycle As Byte, ByVal Frequency As Short) As Boolean
             Return Cmd(BoardID, BoardCmd.PulseWave, Channel, Bias, DutyCycle, U16(Frequency))
