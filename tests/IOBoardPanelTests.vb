@@ -805,14 +805,12 @@ Public Class IOBoardPanelTests
     ''' <summary>
     ''' Runs open; when a dialog of type T shows, answer runs on it from the message loop, and
     ''' other modal windows (message boxes) are closed. Returns the captions of those. A dialog
-    ''' the answer leaves open is cancelled, and the answer's failure is thrown here. The dialog is
-    ''' disposed after: left to the finalizer, Mono's Form.Dispose throws there and ends the run.
+    ''' the answer leaves open is cancelled, and the answer's failure is thrown here.
     ''' </summary>
     Private Shared Function Dialog(Of T As Form)(ByVal open As Action, ByVal answer As Action(Of T)) As List(Of String)
         Dim shown As New List(Of String)
         Dim posted As Boolean
         Dim err As Exception = Nothing
-        Dim found As T = Nothing
         Dim tmr As New Windows.Forms.Timer With {.Interval = 50}
         AddHandler tmr.Tick, Sub()
             For Each m As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso Not TypeOf x Is T).ToList()
@@ -822,7 +820,6 @@ Public Class IOBoardPanelTests
             Dim f As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
             If f IsNot Nothing AndAlso Not posted Then
                 posted = True
-                found = f
                 f.BeginInvoke(New MethodInvoker(Sub()
                                                     Try
                                                         answer(f)
@@ -838,7 +835,6 @@ Public Class IOBoardPanelTests
             open()
         Finally
             tmr.Dispose()
-            If found IsNot Nothing Then found.Dispose()
         End Try
         If err IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(err).Throw()
         Return shown
@@ -851,7 +847,6 @@ Public Class IOBoardPanelTests
     Private Shared Function Calibrate(ByVal p As IOBoardPanel, ByVal full As Boolean) As List(Of String)
         Dim prompts As New List(Of String)
         Dim stage As Integer
-        Dim found As CalibrationForm = Nothing
         Dim tmr As New Windows.Forms.Timer With {.Interval = 50}
         AddHandler tmr.Tick, Sub()
             For Each m As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso Not TypeOf x Is CalibrationForm).ToList()
@@ -862,7 +857,6 @@ Public Class IOBoardPanelTests
             If f Is Nothing Then Return
             If stage = 0 Then
                 stage = 1
-                found = f
                 Dim b As Button = If(full, f.btnFullCal, f.btnQuickCal)
                 f.BeginInvoke(New MethodInvoker(AddressOf b.PerformClick))
             ElseIf stage = 1 AndAlso Not f.btnQuickCal.Visible Then
@@ -884,7 +878,6 @@ Public Class IOBoardPanelTests
             Click(p.btnCalibrateIOBoard)
         Finally
             tmr.Dispose()
-            If found IsNot Nothing Then found.Dispose()
         End Try
         Return prompts
     End Function
