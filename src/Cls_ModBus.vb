@@ -206,8 +206,8 @@ Public Class Cls_ModBus : Implements IDisposable
 
 
     ''' <summary>
-    ''' Returns True on a range mismatch or a channel fault and fills strStatus with one entry per
-    ''' channel. Entries 0 and 1 hold the ranges that SetVoltRanges wrote.
+    ''' Returns True on a failed read, a range mismatch or a channel fault and fills strStatus with
+    ''' one line per channel. Entries 0 and 1 hold the ranges that SetVoltRanges wrote.
     ''' </summary>
     Public Function CheckErrorsVolt(ByRef strStatus As String) As Boolean
         Dim strError As String = String.Empty
@@ -218,9 +218,10 @@ Public Class Cls_ModBus : Implements IDisposable
             error_code = MODBUS_OBJ.ReadInputRegisters(1, 1, 8, Volt_Inputs)
             If error_code <> Result.NO_ERROR Then
                 Logging.LogError("(cls_ModBus) CheckErrorsVolt ReadInputRegisters Error - " & error_code.ToString, False)
+                strStatus = "Modbus Channel Status read failed - " & error_code.ToString
+                Return True
             End If
             Dim blnFault As Boolean = False
-            ' A failed read still reaches these comparisons with whatever the array holds.
             If Volt_Inputs(0) <> m_Settings.VoltRange13 Then
                 strError &= "Range Mismatch 1-3 Val: " & Volt_Inputs(0) & " <> " & m_Settings.VoltRange13 & vbCrLf
                 blnFault = True
@@ -236,18 +237,18 @@ Public Class Cls_ModBus : Implements IDisposable
                 ' 0 = in range. CheckVoltStatus uses the same coding.
                 Dim status As Byte = Volt_Inputs(i) And &H3
                 If status = &H3 Then
-                    ' Labels are i + 1, so entries 2 to 7 print as Channel 3 to 8.
-                    strStatus = strStatus & "Channel " & i + 1 & " : Not Used" & vbCrLf
+                    ' Entries 2 to 7 are channels 1 to 6.
+                    strStatus = strStatus & "Channel " & i - 1 & " : Not Used" & vbCrLf
                 ElseIf status = &H2 Then
-                    strError = strError & " Channel " & i + 1 & " : Under Range" & vbCrLf
-                    strStatus = strStatus & " Channel " & i + 1 & " : Under Range" & vbCrLf
+                    strError = strError & " Channel " & i - 1 & " : Under Range" & vbCrLf
+                    strStatus = strStatus & " Channel " & i - 1 & " : Under Range" & vbCrLf
                     blnFault = True
                 ElseIf status = &H1 Then
-                    strError = strError & " Channel " & i + 1 & " : Over Range"
-                    strStatus = strStatus & " Channel " & i + 1 & " : Over Range"
+                    strError = strError & " Channel " & i - 1 & " : Over Range" & vbCrLf
+                    strStatus = strStatus & " Channel " & i - 1 & " : Over Range" & vbCrLf
                     blnFault = True
                 Else
-                    strStatus = strStatus & " Channel " & i + 1 & " : In Range"
+                    strStatus = strStatus & " Channel " & i - 1 & " : In Range" & vbCrLf
                 End If
             Next
             If blnFault Then

@@ -19,6 +19,8 @@ Public Class ModBusPanel
     Public Sub LoadDev(ByVal index As Integer, ByVal dev As OBDELIA_XML_Parser.OBDELIAApplication.ModbusDev)
         Try
             m_Dev = dev
+            ' Only the micro-volt module gets the ranges that Check Errors reads back.
+            btnCheckErrors.Enabled = dev.isMicroVolt
             lvInputs.Items.Clear()
             If IsVoltage Then
                 For i As Integer = 1 To 8

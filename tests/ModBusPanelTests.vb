@@ -16,6 +16,7 @@ Public Class ModBusPanelTests : Implements IDisposable
                    Dim p As ModBusPanel = Panel(3)
                    Assert.Equal("Connected", p.lblStatus.Text)
                    Assert.Equal(16, p.lvInputs.Items.Count)
+                   Assert.False(p.btnCheckErrors.Enabled)
                    ' The stand-in's inputs follow its coils, so each tick shows the relays set.
                    p.tbHex.Text = "8005"
                    p.btnOutput.PerformClick()
@@ -51,7 +52,7 @@ Public Class ModBusPanelTests : Implements IDisposable
                    Assert.True(UI.WaitFor(Function() Cell(p, 0, 1) <> first))
 
                    p.btnCheckErrors.PerformClick()
-                   Assert.Contains("Channel 8 : In Range", p.tbErrors.Text)
+                   Assert.Contains("Channel 5 : In Range" & vbCrLf & " Channel 6 : In Range" & vbCrLf, p.tbErrors.Text)
                    Assert.EndsWith(vbCrLf & "No errors", p.tbErrors.Text)
                    Assert.Contains("function 6 register 1 = 20 (Wink)", Printed(Sub() p.btnWink.PerformClick()))
                End Sub)
@@ -61,10 +62,7 @@ Public Class ModBusPanelTests : Implements IDisposable
     Public Sub StoppedDevicesLeaveTheTabsUsable()
         UI.Run(Sub()
                    Dim frm As FrmMain = UI.Loaded()
-                   Dim port As Integer
-                   Using r As New Responder
-                       port = r.Port
-                   End Using
+                   Dim port As Integer = FreePort()
                    Dim xml As String = Path.Combine(Path.GetTempPath(), "CalvaVanNoModbus.xml")
                    File.WriteAllText(xml, Text.RegularExpressions.Regex.Replace(File.ReadAllText(UI.SampleXml), "150[23]", port.ToString()))
                    Try
@@ -87,11 +85,8 @@ Public Class ModBusPanelTests : Implements IDisposable
                                         End Sub)
                            Assert.Equal("Output: False", p.lblOutput.Text)
                            Assert.Contains("cannot WriteSingleRegister - NOT_CONNECTED", log)
-                           Assert.Contains("CheckErrorsVolt ReadInputRegisters Error - NOT_CONNECTED", log)
                            Assert.DoesNotContain("[ModBusPanel", log)
                        Next
-                       ' The micro-volt ranges 1 and 0 don't match the zeros of the failed read.
-                       Assert.EndsWith("Errors found", Panel(4).tbErrors.Text)
                    Finally
                        frm.Tabs.SelectedIndex = 0 : frm.txtFileName.Text = UI.SampleXml
                        frm.btnXMLInit.PerformClick()
@@ -150,10 +145,8 @@ Public Class ModBusPanelTests : Implements IDisposable
                        Assert.Equal({3, 2, 1, 0, 0, 3, 3, 3}, s)
                        Dim status As String = Nothing
                        Assert.True(mb.CheckErrorsVolt(status))
-                       For Each e As String In {"Channel 3 : Not Used", "Channel 4 : Under Range", "Channel 5 : Over Range",
-                                                "Channel 6 : In Range", "Channel 7 : In Range", "Channel 8 : Not Used"}
-                           Assert.Contains(e, status)
-                       Next
+                       Assert.Equal({"Modbus Channel Status", "Channel 1 : Not Used", " Channel 2 : Under Range", " Channel 3 : Over Range",
+                                     " Channel 4 : In Range", " Channel 5 : In Range", "Channel 6 : Not Used", ""}, status.Split({vbCrLf}, StringSplitOptions.None))
 
                        Array.Copy(New Short() {0, 3, 0, 0, 0, 0}, 0, r.Regs, 3, 6)
                        Assert.True(mb.Initialize(d))
@@ -162,6 +155,13 @@ Public Class ModBusPanelTests : Implements IDisposable
                        Assert.Contains("Range Mismatch 1-3 Val: 3 <> 2", Logged(Sub() Assert.True(mb.CheckErrorsVolt(status))))
                        r.Regs(1) = 2 : r.Regs(2) = 4
                        Assert.Contains("Range Mismatch 4-6 Val: 4 <> 5", Logged(Sub() Assert.True(mb.CheckErrorsVolt(status))))
+
+                       ' A failed read is reported as such.
+                       Using failed As New Cls_ModBus
+                           Assert.False(failed.Initialize(Dev(FreePort(), micro:=True)))
+                           Assert.Contains("CheckErrorsVolt ReadInputRegisters Error - NOT_CONNECTED", Logged(Sub() Assert.True(failed.CheckErrorsVolt(status))))
+                           Assert.Equal("Modbus Channel Status read failed - NOT_CONNECTED", status)
+                       End Using
 
                        ' isVolt boards report In Range without a read.
                        d.isMicroVolt = False : d.isVolt = True
@@ -198,6 +198,13 @@ Public Class ModBusPanelTests : Implements IDisposable
         Dim frm As FrmMain = UI.Loaded()
         frm.Tabs.SelectedIndex = tab
         Return DirectCast(frm.Tabs.TabPages(tab).Controls(0), ModBusPanel)
+    End Function
+
+    ' A loopback port where nothing listens.
+    Private Shared Function FreePort() As Integer
+        Using r As New Responder
+            Return r.Port
+        End Using
     End Function
 
     Private Shared Function Cell(ByVal p As ModBusPanel, ByVal row As Integer, ByVal col As Integer) As String
