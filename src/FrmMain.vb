@@ -176,18 +176,20 @@ Public Class FrmMain
             Dim IPData As OBDELIA_XML_Parser.OBDELIAApplication.IPAddress
             Dim TabPage As TabPage
             Dim item As ListViewItem
-            IOPanels.Clear()
 
-            If myApp.Devices.IOBoards.Count > 0 Then
-                Dim iCnt As Integer = myApp.Devices.IOBoards.Count
+            ' Stops the boards that the previous load linked, one per panel.
+            If IOPanels.Count > 0 Then
+                Dim iCnt As Integer = IOPanels.Count
                 For Ix = 1 To iCnt
-                    ' This uses the board count of the file just loaded into myApp by LoadFile.
                     If M_IOBoard.StopVoltage(Ix, 1) = 0 Then
                         'Resend
                         M_IOBoard.ResendLast(Ix)
                     End If
                 Next
             End If
+            IOPanels.Clear()
+            ModBusPanels.Clear()
+            KMeterPanels.Clear()
 
             'delete all tabs except the Universal Controls tab
             If Tabs.TabPages.Count > 1 Then
@@ -195,7 +197,10 @@ Public Class FrmMain
                 ' keeps tab 0, the Universal Controls page.
                 For Ix = Tabs.TabPages.Count - 1 To 1 Step -1
 
+                    ' Disposing the page lets its panels go; a Modbus panel closes its connection.
+                    TabPage = Tabs.TabPages(Ix)
                     Tabs.TabPages.RemoveAt(Ix)
+                    TabPage.Dispose()
 
                 Next
             End If

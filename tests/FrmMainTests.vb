@@ -12,6 +12,12 @@ Public Class FrmMainTests
         Return frm.lvDevices.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & " " & i.SubItems(1).Text).ToArray()
     End Function
 
+    ' The connections open to the two Modbus devices, per device.
+    Private Shared Function Links() As String
+        Dim open As Net.NetworkInformation.TcpConnectionInformation() = Net.NetworkInformation.IPGlobalProperties.GetIPGlobalProperties().GetActiveTcpConnections()
+        Return String.Join(" ", {1502, 1503}.Select(Function(port) open.Count(Function(c) c.RemoteEndPoint.Port = port AndAlso c.State = Net.NetworkInformation.TcpState.Established)))
+    End Function
+
     <Fact>
     Public Sub FirstStartShowsVersionAndDefaultXml()
         UI.Run(Sub()
@@ -47,6 +53,30 @@ Public Class FrmMainTests
                    Assert.Equal({"IOBoard 127.0.0.1", "IOBoard 127.0.0.1", "ModBus 127.0.0.1", "ModBus 127.0.0.1", "KMeter 127.0.0.1"}, DeviceRows(frm))
                    Assert.Equal({"Universal Controls", "IOBoard 1", "IOBoard 2", "ModBus 1", "ModBus 2", "KMeter"},
                                 frm.Tabs.TabPages.Cast(Of TabPage).Select(Function(t) t.Text).ToArray())
+
+                   ' Loading again stops the readings of the boards linked before and lets the old
+                   ' Modbus tabs go: board 2 streams, then a file with one board is loaded.
+                   Dim before As String = Links()
+                   Dim p2 As IOBoardPanel = DirectCast(frm.Tabs.TabPages(2).Controls(0), IOBoardPanel)
+                   frm.Tabs.SelectedIndex = 2
+                   p2.nudVoltRate.Value = 100
+                   p2.btnVoltageRequest.PerformClick()
+                   frm.Tabs.SelectedIndex = 0
+                   Dim xml As String = File.ReadAllText(UI.SampleXml), second As Integer = xml.IndexOf("<IOBoard>", xml.IndexOf("</IOBoard>"))
+                   Dim one As String = Path.Combine(Path.GetTempPath(), "CalvaVanOneBoard.xml")
+                   File.WriteAllText(one, xml.Remove(second, xml.IndexOf("</IOBoard>", second) + 10 - second))
+                   frm.txtFileName.Text = one
+                   frm.btnXMLInit.PerformClick()
+                   Assert.Equal(5, frm.Tabs.TabPages.Count)
+                   Using board2 As New Net.Sockets.UdpClient(5002)
+                       board2.Client.ReceiveTimeout = 1000
+                       Dim from As Net.IPEndPoint = Nothing
+                       Assert.Throws(Of Net.Sockets.SocketException)(Function() board2.Receive(from))
+                   End Using
+                   frm.txtFileName.Text = UI.SampleXml
+                   frm.btnXMLInit.PerformClick()
+                   ' Windows closed before (a new start) keep theirs, so the count must stay as it was.
+                   Assert.True(UI.WaitFor(Function() Links() = before), Links() & " <> " & before)
                End Sub)
     End Sub
 
