@@ -35,7 +35,18 @@ Public Class CalibrationForm
             Return myCurrent
         End Get
         Set(value As IOB_Calibration)
-            myCurrent = value
+            ' The form calibrates a copy, so Cancel leaves the caller's calibration unchanged.
+            myCurrent = New IOB_Calibration
+            With myCurrent.ScaleFactor
+                .sink_current.scale = value.ScaleFactor.sink_current.scale
+                .sink_current.Offset = value.ScaleFactor.sink_current.Offset
+                .source_current.scale = value.ScaleFactor.source_current.scale
+                .source_current.Offset = value.ScaleFactor.source_current.Offset
+            End With
+            For Index As Integer = 0 To 31
+                myCurrent.Voltages.Channel(Index).ScaleFactor = value.Voltages.Channel(Index).ScaleFactor
+                myCurrent.Voltages.Channel(Index).Offset = value.Voltages.Channel(Index).Offset
+            Next
         End Set
     End Property
 #End Region
@@ -51,7 +62,7 @@ Public Class CalibrationForm
 
     Public Sub CALIOBoard_MsgReceived(Board As Integer, dataType As MsgType, StrData As String)
         Dim TempValue As Integer
-        If dataType = MsgType.VoltRead Then
+        If dataType = MsgType.VoltRead AndAlso Board = BoardID Then
             ' States 1 to 10 read the channel under calibration. States 11 to 20 parse fixed
             ' channels 40 and 41 inside their own cases.
             If CalSTATE < 11 Then ParseVoltage(StrData, Channel, TempValue)
@@ -131,8 +142,8 @@ Public Class CalibrationForm
 
             End Select
 
-            ' This is set for any VoltRead message, even one whose state matches no case. Any
-            ' reply ends the current wait.
+            ' This is set for any VoltRead message of this board, even one whose state matches no
+            ' case. Any such reply ends the current wait.
             blnCALStateDone = True
         End If
     End Sub

@@ -49,6 +49,21 @@ Partial Public Class IOBoardPanel
 #End Region
 
 #Region "Bias/Voltage"
+    '--------------------- CBO BIAS (one channel) --------------------------
+    ' Joined to the 32 boxes in New. SelectionChangeCommitted comes only from the user's choice,
+    ' so the boxes that the bias-all buttons and Soft Reset set from code send nothing again.
+    Private Sub CboBias_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Try
+            Dim bias As IOBoardConstants.BoardBiases = [Enum].Parse(GetType(IOBoardConstants.BoardBiases), CStr(CType(sender, ComboBox).SelectedItem))
+            If (Not FrmMain.M_IOBoard.BiasBoard(Board, bias, Array.IndexOf(m_cbChannelBias, sender))) Then
+                EchoResend(Board)
+            End If
+        Catch ex As Exception
+            LogIOError(Nothing, _
+            "[IOBoardPanel CboBias] : Error trying to Bias the channel: " & ex.Message, False)
+        End Try
+    End Sub
+
     '--------------------- BTN VBIAS --------------------------
     Private Sub BtnVBias_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnVBias.Click
         Try

@@ -487,8 +487,8 @@ Partial Public Class IOBoardPanel
         Else : lblSendDataErr.Visible = False
         End If
 
-        txtDSByte1.Text = (NumBytes \ 255).ToString("X2")
-        txtDSByte2.Text = (NumBytes Mod 255).ToString("X2")
+        txtDSByte1.Text = (NumBytes \ 256).ToString("X2")
+        txtDSByte2.Text = (NumBytes Mod 256).ToString("X2")
 
     End Sub
 

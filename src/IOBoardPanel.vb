@@ -106,6 +106,9 @@ Partial Public Class IOBoardPanel
         m_txtVChannel = ControlArrayUtils.GetControlArray(Me, "txtChannel")
         m_txtDiagnostic = ControlArrayUtils.GetControlArray(Me, "txtDgnst")
         m_cbChannelBias = ControlArrayUtils.GetControlArray(Me, "cboBias")
+        For Each cbo As ComboBox In m_cbChannelBias
+            AddHandler cbo.SelectionChangeCommitted, AddressOf CboBias_SelectionChangeCommitted
+        Next
         ThreadSafeForwardMsg = New ForwardMsg(AddressOf ForwardMessage)
         resendPacket = New Byte(2)() {}
         CanList = New List(Of Can_Msg)

@@ -48,6 +48,21 @@ Public Class IOBoardPanelTests
     End Sub
 
     <Fact>
+    Public Sub AChannelsBiasBoxBiasesThatChannel()
+        UI.Run(Sub()
+            Dim p As IOBoardPanel = Panel(1)
+            p.rbRaw.Checked = True
+            Click(p.btnNoBias)
+            ' Text set from code, as the bias-all buttons do, sends nothing.
+            p.cboBias3.Text = "V"
+            Assert.Equal("100", Read(p)(3))
+            Choose(p.cboBias4, "V")
+            Dim raw As String() = Read(p)
+            Assert.Equal({"100", "12100", "100"}, {raw(3), raw(4), raw(5)})
+        End Sub)
+    End Sub
+
+    <Fact>
     Public Sub GetVoltageShowsRawOrEngineeringUnits()
         UI.Run(Sub()
             Dim p As IOBoardPanel = Panel(1)
@@ -122,6 +137,7 @@ Public Class IOBoardPanelTests
             Click(p.btnFDCANReset)
             Assert.Equal("None", p.lblMode.Text)
             Assert.Equal("None", p.lblFDMode.Text)
+            Assert.Equal({"CanStatus: 00 FF 00 00"}, Logged(p, p.btnGetCANStatus, 1))
         End Sub)
     End Sub
 
@@ -184,6 +200,9 @@ Public Class IOBoardPanelTests
             AddCan(p, "7E0", MultiFrame)
             Click(p.btnSendCAN)
             Assert.True(UI.WaitFor(Function() Rx(p.lvCanTraffic) = 4))
+            ' The board puts back the frames that the dialog built.
+            Assert.Equal({"10-0E-11-22-33-44-55-66", "21-77-88-99-AA-BB-CC-DD", "22-EE-00-00-00-00-00-00"},
+                         Rows(p.lvCanTraffic).Where(Function(r) r.StartsWith("RX")).Skip(1).Select(Function(r) r.Split("|"c)(3)))
 
             ' Schedule the first message in slot 2; picking the slot shows it again.
             Click(p.btnCANBwd)
@@ -311,6 +330,7 @@ Public Class IOBoardPanelTests
             Assert.Equal("TX ID: 0123", p.lbFDCANMsg.Items(1))
             Assert.False(p.btnFDCANBack.Enabled Or p.btnFDCANForward.Enabled)
 
+            p.txtFDCANReceiveId.Text = "1."
             p.txtFDCANReceiveId.Text = "FFFFFFFF"
             Assert.Equal("1FFFFFFF", p.txtFDCANReceiveId.Text)
             p.txtFDCANReceiveId.Text = "123"
@@ -430,6 +450,9 @@ Public Class IOBoardPanelTests
             Assert.False(p.lblSendDataErr.Visible)
             Assert.Equal("00", p.txtDSByte1.Text)
             Assert.Equal("01", p.txtDSByte2.Text)
+            p.txtSend.Text = New String("3"c, 510)
+            Assert.Equal({"00", "FF"}, {p.txtDSByte1.Text, p.txtDSByte2.Text})
+            p.txtSend.Text = "3F"
             p.lblVersion.Text = ""
             Assert.Equal({"Echo: 3F"}, Logged(p, p.btnSend, 1))
             Assert.True(UI.WaitFor(Function() p.lblVersion.Text = "StandIn 1.0"))
@@ -609,11 +632,30 @@ Public Class IOBoardPanelTests
     End Sub
 
     <Fact>
+    Public Sub CalibrationCancelledLeavesTheEntryAndThePanel()
+        UI.Run(Sub()
+            Dim frm As FrmMain = UI.Loaded()
+            Dim p As IOBoardPanel = Panel(1)
+            Try
+                Calibrate(p, False, keep:=False)
+                Dim cal As IOB_Calibration = FrmMain.myApp.Devices.IOBoards(0).IOBoard_Calibration
+                Assert.Equal({0.001F, 0.001F, 0.01F}, {cal.Voltages.Channel(0).ScaleFactor, cal.Voltages.Channel(8).ScaleFactor, cal.ScaleFactor.sink_current.scale})
+                Assert.Equal(0.001F, p.fScaleFactor(8))
+            Finally
+                Reload(frm)
+            End Try
+        End Sub)
+    End Sub
+
+    <Fact>
     Public Sub FullCalibrationMeasuresEveryChannel()
         UI.Run(Sub()
             Dim frm As FrmMain = UI.Loaded()
             Dim p As IOBoardPanel = Panel(1)
             Try
+                ' Board 2's readings, streaming meanwhile, are not board 1's.
+                Panel(2).nudVoltRate.Value = 100
+                Click(Panel(2).btnVoltageRequest)
                 Assert.Equal(32, Calibrate(p, True).Where(Function(s) s.StartsWith("Please measure")).Count())
                 Dim cal As IOB_Calibration = FrmMain.myApp.Devices.IOBoards(0).IOBoard_Calibration
                 For i As Integer = 0 To 31
@@ -631,6 +673,14 @@ Public Class IOBoardPanelTests
     Private Shared Function Panel(ByVal board As Integer) As IOBoardPanel
         Return DirectCast(UI.Loaded().Tabs.TabPages(board).Controls(0), IOBoardPanel)
     End Function
+
+    ''' <summary>
+    ''' Picks the item in the box as the user does, which commits the choice.
+    ''' </summary>
+    Private Shared Sub Choose(ByVal c As ComboBox, ByVal item As String)
+        c.SelectedItem = item
+        GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+    End Sub
 
     Private Shared Sub Reload(ByVal frm As FrmMain)
         frm.txtFileName.Text = UI.SampleXml
@@ -844,7 +894,7 @@ Public Class IOBoardPanelTests
     ''' Runs the panel's calibration window: each voltage prompt is answered with the channel's
     ''' number in volts, the resistor with 250 ohm, then Use New Values. Returns the prompts.
     ''' </summary>
-    Private Shared Function Calibrate(ByVal p As IOBoardPanel, ByVal full As Boolean) As List(Of String)
+    Private Shared Function Calibrate(ByVal p As IOBoardPanel, ByVal full As Boolean, Optional ByVal keep As Boolean = True) As List(Of String)
         Dim prompts As New List(Of String)
         Dim stage As Integer
         Dim tmr As New Windows.Forms.Timer With {.Interval = 50}
@@ -863,7 +913,7 @@ Public Class IOBoardPanelTests
                 stage = 2
             ElseIf stage = 2 AndAlso f.btnQuickCal.Visible Then
                 stage = 3
-                f.btnWriteFile.PerformClick()
+                Call If(keep, f.btnWriteFile, f.btnCancel).PerformClick()
             ElseIf f.pnlResistor.Visible Then
                 f.tbResistor.Text = "250"
                 f.btnResistorOk.PerformClick()

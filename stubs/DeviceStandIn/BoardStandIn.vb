@@ -10,12 +10,14 @@
 '   So the sample calibration (scale 0.001, offset 100; currents 0.01, offset 100) reads volts and mA.
 ' - A single voltage read is answered by one VoltRead; a voltage request repeats it every rate ms
 '   (at least 10) until a stop for that slot.
-' - Version request: "StandIn 1.0". CAN/FD status: [bus][configured mode][0][0].
+' - Version request: "StandIn 1.0". CAN/FD status: [bus][configured mode, FF when none][0][0]; a
+'   CAN or FD reset clears that bus's mode.
 ' - Each CAN or FD frame sent to it comes back as a received frame (slot = schedule slot, 0 for a
-'   direct send; time stamp = ms since start). A multi-frame message goes back as ISO-TP style frames
-'   of 8 (CAN) or 64 (FD) bytes: single frame [len][data], else first frame [1L][LL][data...] and
-'   consecutive frames [2n][data...]. A scheduled frame (or multi-frame set) repeats every rate ms
-'   (at least 5) until its slot is stopped or CAN/FD is reset.
+'   direct send; time stamp = ms since start). A multi-frame message comes as the program builds it:
+'   the first frame whole ([1L][LL] and its data), then the later frames' data. It goes back as those
+'   frames of 8 (CAN) or 64 (FD) bytes: the first frame, then [2n] and the next 7 (63) bytes each. A
+'   scheduled frame (or multi-frame set) repeats every rate ms (at least 5) until its slot is stopped
+'   or CAN/FD is reset.
 ' - Test packets: an Other packet "TEST n" every interval ms (at least 10) until stopped.
 ' - Triggers: type 1 fires when the channel's reading is at or above the value in its data (first
 '   value, 2 bytes high byte first, raw counts), type 2 when below it; type 3 removes the trigger.
@@ -62,7 +64,7 @@ Public Module BoardStandIn
         Private m_Prim, m_Card0 As Boolean
         Private ReadOnly m_Jobs As New Dictionary(Of String, Job)
         Private ReadOnly m_Trigs As New Dictionary(Of Integer, Trig)
-        Private ReadOnly m_Mode(1) As Byte
+        Private ReadOnly m_Mode() As Byte = {&HFF, &HFF}
         Private m_Client As IPEndPoint
         Private m_Count As Integer
 
@@ -160,6 +162,7 @@ Public Module BoardStandIn
                     m_Jobs.Remove(If(code = BoardCmd.StopSched, "C", "F") & a(0))
                 Case BoardCmd.ResetCAN, BoardCmd.ResetFD
                     Dim prefix As String = If(code = BoardCmd.ResetCAN, "C", "F")
+                    m_Mode(If(code = BoardCmd.ResetCAN, 0, 1)) = &HFF
                     For Each k As String In m_Jobs.Keys.Where(Function(x) x.StartsWith(prefix)).ToList()
                         m_Jobs.Remove(k)
                     Next
@@ -224,19 +227,12 @@ Public Module BoardStandIn
             Dim data() As Byte = a.Skip(19).ToArray()
             Dim n As Integer = Math.Min(data.Length, If(mf, 4095, size))
             data = data.Take(n).ToArray()
-            Dim segs As New List(Of Byte())
-            If Not mf Then
-                segs.Add(data)
-            ElseIf n < size Then
-                segs.Add({CByte(n)}.Concat(data).ToArray())
-            Else
-                segs.Add({CByte(&H10 Or (n >> 8)), CByte(n And &HFF)}.Concat(data.Take(size - 2)).ToArray())
-                Dim sn As Integer = 1
-                For i As Integer = size - 2 To n - 1 Step size - 1
-                    segs.Add({CByte(&H20 Or (sn And &HF))}.Concat(data.Skip(i).Take(size - 1)).ToArray())
-                    sn += 1
-                Next
-            End If
+            Dim segs As New List(Of Byte()) From {data.Take(size).ToArray()}
+            Dim sn As Integer = 1
+            For i As Integer = size To n - 1 Step size - 1
+                segs.Add({CByte(&H20 Or (sn And &HF))}.Concat(data.Skip(i).Take(size - 1)).ToArray())
+                sn += 1
+            Next
             Dim ts() As Byte = U16(m_Clock.ElapsedMilliseconds And &HFFFF)
             Dim id() As Byte = a.Skip(5).Take(4).ToArray()
             Dim r As New List(Of Byte())

@@ -22,7 +22,7 @@
 '   &H82 FDCanMsg    [slot][ID 4][29-bit 1/0][flags][time 2][len][data len][status 2]
 '   &H83 TriggerFlag [channel][trigger number] (0-based)
 '   &H84 Version     version text
-'   &H85 CanStatus   [bus 0 CAN / 1 FD][mode][tx errors][rx errors]
+'   &H85 CanStatus   [bus 0 CAN / 1 FD][mode, FF when none][tx errors][rx errors]
 '   &H87 Other       e.g. test packets; unknown codes are raised as Other with Code included.
 ' CAN buffers: MapCanBuffer/MapFDCanBuffer map a buffer number to a CAN ID (and tell the board).
 '   Mode 3 = receive-all: the buffer collects every received frame under the ID it was mapped
@@ -127,8 +127,10 @@ Namespace IOBoard2
             Return New String(b.Skip(start).Select(Function(x) ChrW(x)).ToArray())
         End Function
 
+        ''' <summary>The bytes of the hex digits up to the first other character (spaces and '-' are
+        ''' skipped), as HexStringToLong reads them: "01.2" gives 01.</summary>
         Friend Function HexToBytes(ByVal hex As String) As Byte()
-            hex = If(hex, "").Replace(" ", "").Replace("-", "")
+            hex = New String(If(hex, "").Replace(" ", "").Replace("-", "").TakeWhile(Function(c) Uri.IsHexDigit(c)).ToArray())
             Dim r As New List(Of Byte)
             For i As Integer = 0 To hex.Length - 1 Step 2
                 r.Add(Convert.ToByte(hex.Substring(i, Math.Min(2, hex.Length - i)), 16))

@@ -13,10 +13,11 @@ Namespace Utils
         End Function
 
         ''' <summary>
-        ''' Reads hex text, with or without a "&amp;H" or "0x" prefix, as a number. Empty text gives 0.
+        ''' Reads hex text, with or without a "&amp;H" or "0x" prefix, as a number: the hex digits up
+        ''' to the first other character, as Val does with &amp;H ("1." gives 1). No digits give 0.
         ''' </summary>
         Public Function HexStringToLong(ByVal strHex As String) As Long
-            strHex = StripHex(strHex)
+            strHex = New String(StripHex(strHex).TakeWhile(Function(c) Uri.IsHexDigit(c)).ToArray())
             If strHex.Length = 0 Then Return 0
             Return Convert.ToInt64(strHex, 16)
         End Function
