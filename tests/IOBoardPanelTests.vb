@@ -360,6 +360,10 @@ Public Class IOBoardPanelTests
             b.Close()
             p.chkCAN.Checked = False
             p.chkCANFD.Checked = True
+            ' Hex text is read up to its first other character, and nothing earlier is resent.
+            AddFd(p, "123", "01.2")
+            SendFd(p)
+            Assert.Matches("^RX11\|00000123\|[0-9A-F]{4}\|01\|0000$", Rows(p.lvFDTraffic).Last())
 
             Dim canClear As Boolean = p.btnClearCANMsg.Enabled
             Click(p.btnFDCANClear)
