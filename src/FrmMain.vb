@@ -108,12 +108,13 @@ Public Class FrmMain
     End Sub
 
     ''' <summary>
-    ''' Sends the same voltage-off sequence as FormClosing and btnXMLInit.
+    ''' Sends the same voltage-off sequence as FormClosing and btnXMLInit, to the boards that are
+    ''' linked, one per panel in IOPanels.
     ''' </summary>
     Public Sub StopVoltage()
 
-        If myApp.Devices.IOBoards.Count > 0 Then
-            Dim iCnt As Integer = myApp.Devices.IOBoards.Count
+        If IOPanels.Count > 0 Then
+            Dim iCnt As Integer = IOPanels.Count
             For Ix = 1 To iCnt
                 If M_IOBoard.StopVoltage(Ix, 1) = 0 Then
                     'Resend
@@ -177,16 +178,8 @@ Public Class FrmMain
             Dim TabPage As TabPage
             Dim item As ListViewItem
 
-            ' Stops the boards that the previous load linked, one per panel.
-            If IOPanels.Count > 0 Then
-                Dim iCnt As Integer = IOPanels.Count
-                For Ix = 1 To iCnt
-                    If M_IOBoard.StopVoltage(Ix, 1) = 0 Then
-                        'Resend
-                        M_IOBoard.ResendLast(Ix)
-                    End If
-                Next
-            End If
+            ' Stops the boards that the previous load linked, before their panels are cleared.
+            StopVoltage()
             IOPanels.Clear()
             ModBusPanels.Clear()
             KMeterPanels.Clear()
