@@ -14,9 +14,12 @@ Public Class BufferDisplay
 #Region "Constructors"
     Public Sub Display(ByVal BufferSelected As Short, ByVal Board As Integer, Optional ByVal isFDCAN As Boolean = False)
         m_Board = Board
+        ' The flag is kept first, so tab changes, Pop and Clear act on the kind of buffer shown.
+        m_IsCANFD = isFDCAN
         ' Tabs are zero-based and buffers one-based. If the index changes, SelectedIndexChanged
-        ' already redraws with m_IsCANFD; the call below redraws again with this argument.
+        ' already redraws; the call below redraws again.
         TCBufferSelect.SelectedIndex = BufferSelected - 1
+        gbBuffer.Text = TCBufferSelect.TabPages(TCBufferSelect.SelectedIndex).Text
         ShowBuffer(BufferSelected, isFDCAN)
         Me.Show()
     End Sub
@@ -176,7 +179,7 @@ Public Class BufferDisplay
 
                 Else
 
-                    lblPeek.Text = "Popped Item: N/A"
+                    lblPop.Text = "Popped Item: N/A"
 
                 End If
 
@@ -280,8 +283,7 @@ Public Class BufferDisplay
     End Sub
 
     Private Sub TCBufferSelect_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TCBufferSelect.Click
-        ' The group box caption only follows tab clicks; an index set from code leaves it
-        ' unchanged.
+        ' The group box caption follows tab clicks here and the buffer that Display shows.
         gbBuffer.Text = TCBufferSelect.TabPages(TCBufferSelect.SelectedIndex).Text
     End Sub
 End Class

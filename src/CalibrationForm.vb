@@ -332,9 +332,12 @@ Public Class CalibrationForm
                 lblVALPrompt.Text = "User Canceled"
                 Return False
             End If
-            ' If the entry is not numeric, bias stays 0, and the slope comes out 0 without an
-            ' error.
-            If IsNumeric(tbPrompt.Text) Then bias = CDbl(tbPrompt.Text)
+            ' An entry that is not numeric fails the channel, so no slope of 0 is stored.
+            If Not IsNumeric(tbPrompt.Text) Then
+                lblVALPrompt.Text = "The measured voltage must be a number"
+                Return False
+            End If
+            bias = CDbl(tbPrompt.Text)
 
             lblVALPrompt.Text = "Calculating the scale on Channel #" & Channel + 1
 
@@ -357,8 +360,12 @@ Public Class CalibrationForm
             Dim avgVolt As Double = totalVolt / 5.0
 
             ' Scale is volts per reading count above the lowest unbiased reading. With bias 5.0,
-            ' minOffset 100 and avgVolt 2100, slope is 5.0 / 2000 = 0.0025. If avgVolt equals
-            ' minOffset, the Double division gives Infinity or NaN rather than throwing.
+            ' minOffset 100 and avgVolt 2100, slope is 5.0 / 2000 = 0.0025. A biased average equal
+            ' to minOffset has no scale, so the channel fails.
+            If avgVolt = minOffset Then
+                lblVALPrompt.Text = "Channel #" & Channel + 1 & " did not change with the bias"
+                Return False
+            End If
             slope = (bias / (avgVolt - minOffset))
             FrmMain.M_IOBoard.BiasBoard(BoardID, BoardBiases.GVBias, Channel)
             Return True

@@ -43,6 +43,7 @@ Partial Public Class IOBoardPanel
         Catch ex As Exception
             LogIOError(Nothing, _
             "[IOBoardPanel BtnSoftReset_Click] Error :" & ex.Message, False)
+            btnSoftReset.Enabled = True
         End Try
     End Sub
 
@@ -507,6 +508,7 @@ Partial Public Class IOBoardPanel
         Catch ex As Exception
             LogIOError(Nothing, _
             "[IOBoardPanel BtnCANMAP] Error trying to map a can buffer", False)
+            btnCANMap.Enabled = True
         End Try
     End Sub
 
@@ -539,6 +541,7 @@ Partial Public Class IOBoardPanel
             btnFDCANMap.Enabled = True
         Catch ex As Exception
             LogIOError(Nothing, "[IOBoardPanel BtnFDCANMap] Error trying to map a FD can buffer", False)
+            btnFDCANMap.Enabled = True
         End Try
     End Sub
 

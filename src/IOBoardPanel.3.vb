@@ -338,8 +338,13 @@ Partial Public Class IOBoardPanel
         FrmMain.M_IOBoard.GetFDCanStatus(Board)
     End Sub
     Private Sub BtnSendIO_Click(sender As Object, e As EventArgs) Handles btnSendIO.Click
-        ' The text is read as hex and must fit a Byte, e.g. "FF" is 255. "1FF" (511) does not fit.
-        If Not (FrmMain.M_IOBoard.SendIO(Board, CByte(Convert.ToInt32(tbDigitalIO.Text, 16)))) Then EchoResend(Board)
+        Try
+            ' The text is read as hex and must fit a Byte, e.g. "FF" is 255. Other text, such as
+            ' "1.", is logged and nothing is sent.
+            If Not (FrmMain.M_IOBoard.SendIO(Board, CByte(Convert.ToInt32(tbDigitalIO.Text, 16)))) Then EchoResend(Board)
+        Catch ex As Exception
+            LogIOError(Nothing, "[IOBoardPanel BtnSendIO] Send IO Failed: " & ex.Message, False)
+        End Try
     End Sub
 
     Private Sub BtnGetVers_Click(sender As Object, e As EventArgs) Handles btnGetVers.Click
@@ -419,14 +424,19 @@ Partial Public Class IOBoardPanel
         End Try
     End Sub
     ''' <summary>
-    ''' Retries every 50 Systime.Pause units until ResendLast reports True. There is no attempt
-    ''' limit, so a caller on the UI thread does not return while the board keeps refusing; only an
-    ''' exception ends the loop early.
+    ''' Retries every 50 Systime.Pause units until ResendLast reports True, at most five times, so
+    ''' a board that keeps refusing is logged and the caller on the UI thread goes on.
     ''' </summary>
     Private Sub EchoResend(BoardID As Integer)
+        Dim iTries As Integer = 0
         Try
             Do
                 Systime.Pause(50)
+                iTries += 1
+                If iTries > 5 Then
+                    LogIOError(Nothing, "[IOBoardPanel EchoResend] Board " & BoardID & " did not answer after 5 resends", False)
+                    Exit Do
+                End If
             Loop Until (FrmMain.M_IOBoard.ResendLast(BoardID) = True)
         Catch ex As Exception
             LogIOError(Nothing, "[IOBoardPanel EchoResend] Failed:" & ex.Message, False)
@@ -514,13 +524,16 @@ Partial Public Class IOBoardPanel
 
             ' New calibration values are kept in the panel and in the device settings only when
             ' the dialog returns OK; Cancel leaves both unchanged.
-            If (calIOBoard.ShowDialog() = Windows.Forms.DialogResult.OK) Then        'Call the form
-                myCalis = calIOBoard.IO_Settings      'Save the new calibration values
-                FrmMain.myApp.Devices.IOBoards(Board - 1).IOBoard_Calibration = myCalis
-                LoadCalibration()
-            End If
-            RemoveHandler ioB.MsgReceived, AddressOf calIOBoard.CALIOBoard_MsgReceived
-            calIOBoard.Dispose()
+            Try
+                If (calIOBoard.ShowDialog() = Windows.Forms.DialogResult.OK) Then        'Call the form
+                    myCalis = calIOBoard.IO_Settings      'Save the new calibration values
+                    FrmMain.myApp.Devices.IOBoards(Board - 1).IOBoard_Calibration = myCalis
+                    LoadCalibration()
+                End If
+            Finally
+                RemoveHandler ioB.MsgReceived, AddressOf calIOBoard.CALIOBoard_MsgReceived
+                calIOBoard.Dispose()
+            End Try
         Catch ex As Exception
             LogIOError(Nothing, "[IOBoardPanel BtnCalibrateIOBoard] : Error trying to calibrate the IO board: " & ex.Message, False)
         End Try

@@ -112,8 +112,8 @@ Public Class frmCanMsgAdd
 
         tbCan0.ReadOnly = True
         ' "10" marks a first frame. It is read-only so the sequence numbering in btnAddFrame_Click
-        ' starts from it.
-        tbCan0.Text = 10
+        ' starts from it. Leaving multi-frame mode keeps the box as it is.
+        If rbMultiFrame.Checked Then tbCan0.Text = 10
         tbCan1.BackColor = Color.LightGreen
     End Sub
 
@@ -128,8 +128,8 @@ Public Class frmCanMsgAdd
         If lbFrames.Items.Count = 0 Then
             ' The first frame's byte 1 is the total length, and this frame carries only 6 data
             ' bytes, so the rest is what later frames must supply. A length of 0x14 (20) leaves
-            ' 14.
-            lenMFMsg = CShort("&H" & tbCan1.Text) - 6
+            ' 14. Hex text is read up to its first other character, so an empty box reads 0.
+            lenMFMsg = Utils.Utils.HexStringToLong(tbCan1.Text) - 6
         Else
             ' FrameCount holds the data bytes of the previous frame (7 for a full one), so each
             ' add subtracts what the last add set. For 20: 14, then 7, then 0.
@@ -137,7 +137,6 @@ Public Class frmCanMsgAdd
         End If
 
         FrameText = tbCan0.Text & tbCan1.Text & tbCan2.Text & tbCan3.Text & tbCan4.Text & tbCan5.Text & tbCan6.Text & tbCan7.Text
-        lbFrames.Items.Add(FrameText)
         lblErr.Visible = False
 
         tbCan0.ReadOnly = True
@@ -164,7 +163,8 @@ Public Class frmCanMsgAdd
             tbCan0.ReadOnly = False
             Exit Sub
         End If
-
+        ' The frame is kept only once its sequence byte has passed the check above.
+        lbFrames.Items.Add(FrameText)
 
         tbCan1.Text = "00"
         tbCan2.Text = "00"
@@ -375,14 +375,17 @@ Public Class frmCanMsgAdd
 
         ' A LightGreen tbCan1 marks the length byte of a first frame, so this check runs only
         ' there.
-        If tbCan1.BackColor = Color.LightGreen AndAlso Convert.ToInt16(tbCan1.Text, 16) < 8 Then
+        ' Hex text is read up to its first other character, so an empty box reads 0.
+        If tbCan1.BackColor = Color.LightGreen AndAlso Utils.Utils.HexStringToLong(tbCan1.Text) < 8 Then
             lblErr.Text = "The value for this field cannot be less than 8"
             lblErr.Visible = True
             btnAddFrame.Enabled = False
             btnAddMsg.Enabled = False
         Else
             lblErr.Visible = False
-            btnAddFrame.Enabled = True
+            ' Frames are added only in multi-frame mode, while the last frame has not locked the
+            ' boxes.
+            btnAddFrame.Enabled = rbMultiFrame.Checked AndAlso Not tbCan1.ReadOnly
             btnAddMsg.Enabled = True
         End If
     End Sub
@@ -395,14 +398,15 @@ Public Class frmCanMsgAdd
     End Sub
 
     ''' <summary>
-    ''' Any non-empty box is rewritten as two upper-case hex digits, so "A" becomes "0A".
+    ''' Any non-empty box is rewritten as two upper-case hex digits, so "A" becomes "0A". The hex
+    ''' digits before any other character count, so "1." becomes "01" and "." becomes "00".
     ''' </summary>
     Private Shared Sub ValidateTextFields(ByVal sender As Object, ByVal e As EventArgs) Handles tbCan7.Validated, tbCan5.Validated, tbCan6.Validated, tbCan4.Validated, tbCan3.Validated, tbCan2.Validated, tbCan1.Validated, tbCan0.Validated
         Dim textBox As TextBox = CType(sender, TextBox)
         If textBox.Text.Length = 0 Then Return
 
         ' Pad a leading zero and convert to uppercase.
-        textBox.Text = Convert.ToInt16(textBox.Text, 16).ToString("X2")
+        textBox.Text = Utils.Utils.HexStringToLong(textBox.Text).ToString("X2")
     End Sub
 
     Private Sub frmCanMsgAdd_Load(sender As System.Object, e As System.EventArgs) Handles Me.Load

@@ -16,9 +16,9 @@ Public Class frmFDCANMsgAdd
             canMsg.bln29Bit = chk29bit.Checked
             canMsg.blnMF = False
             canMsg.strTXID = txtTXCANId.Text
-            ' Separators are removed so msgLen counts bytes: "01 02-03" becomes "010203", giving
-            ' 3.
-            canMsg.strMsg = txtCan.Text.Replace("-", "").Replace(" ", "")
+            ' Separators are removed so msgLen counts bytes: "01 02-03.04" becomes "01020304",
+            ' giving 4.
+            canMsg.strMsg = txtCan.Text.Replace("-", "").Replace(" ", "").Replace(".", "")
             canMsg.msgLen = canMsg.strMsg.Length \ 2
         Catch ex As Exception
             ' Errors are logged and whatever fields were already set are still returned.
@@ -38,7 +38,7 @@ Public Class frmFDCANMsgAdd
         ' when the user enters the message, check if it is multiple of 2
         ' validate that the length is correct
         Dim strValueNoSeparator As String
-        strValueNoSeparator = txtCan.Text.Replace("-", "").Replace(" ", "")
+        strValueNoSeparator = txtCan.Text.Replace("-", "").Replace(" ", "").Replace(".", "")
 
         ' Two hex characters per byte, so the 128-character limit is 64 bytes.
         If ((strValueNoSeparator.Length Mod 2) <> 0) Then

@@ -161,6 +161,11 @@ Public Class IOBoardPanelTests
                        Assert.Equal("1FFFFFFF", f.txtTXCANID.Text)
                        f.cb29bit.Checked = False
                        Assert.Equal("07FF", f.txtTXCANID.Text)
+                       ' A byte box reads its hex digits before a '.'; single frames add no frame.
+                       f.tbCan2.Text = "1."
+                       f.ValidateChildren()
+                       Assert.Equal("01", f.tbCan2.Text)
+                       Assert.False(f.btnAddFrame.Enabled)
                    End Sub)
             Assert.Equal({"29 Bit: False   Multiframe:False    MsgLen:8", "TX ID: 123", "Msg: 11-22-33-44-55-66-77-88", "Scheduled: Not Yet     Slot:0"}, Items(p.lbCANMsg))
             Assert.True(p.btnSendCAN.Enabled And p.btnClearCANMsg.Enabled)
@@ -168,7 +173,19 @@ Public Class IOBoardPanelTests
             AddCan(p, Nothing, Nothing, Nothing)
             Assert.Equal("TX ID: 123", p.lbCANMsg.Items(1))
 
-            AddCan(p, "7E0", MultiFrame)
+            AddCan(p, "7E0", MultiFrame,
+                   Sub(f)
+                       ' An empty length is refused; a first frame without 10 is not kept.
+                       f.rbMultiFrame.Checked = True
+                       f.tbCan1.Text = ""
+                       f.ValidateChildren()
+                       Assert.True(f.lblErr.Visible)
+                       Assert.False(f.btnAddFrame.Enabled)
+                       f.btnClearFrame.PerformClick()
+                       f.btnAddFrame.PerformClick()
+                       Assert.Empty(f.lbFrames.Items)
+                       f.tbCan0.Text = "10"
+                   End Sub)
             Assert.Equal({"29 Bit: False   Multiframe:True    MsgLen:16", "TX ID: 7E0     RX ID:7E8    TBF:20",
                           "Msg: 10-0E-11-22-33-44-55-66-77-88-99-AA-BB-CC-DD-EE", "Scheduled: Not Yet     Slot:0"}, Items(p.lbCANMsg))
             Click(p.btnCANBwd)
@@ -360,10 +377,11 @@ Public Class IOBoardPanelTests
             b.Close()
             p.chkCAN.Checked = False
             p.chkCANFD.Checked = True
-            ' Hex text is read up to its first other character, and nothing earlier is resent.
-            AddFd(p, "123", "01.2")
+            ' A '.' separates bytes, as ' ' and '-' do.
+            AddFd(p, "123", "01.02")
+            Assert.Equal("29 Bit: False   Multiframe:False    MsgLen:2", p.lbFDCANMsg.Items(0))
             SendFd(p)
-            Assert.Matches("^RX11\|00000123\|[0-9A-F]{4}\|01\|0000$", Rows(p.lvFDTraffic).Last())
+            Assert.Matches("^RX11\|00000123\|[0-9A-F]{4}\|01-02\|0000$", Rows(p.lvFDTraffic).Last())
 
             Dim canClear As Boolean = p.btnClearCANMsg.Enabled
             Click(p.btnFDCANClear)
@@ -536,6 +554,10 @@ Public Class IOBoardPanelTests
             Assert.False(p.btnSendIO.Enabled)
             p.tbDigitalIO.Text = "A5"
             Assert.Equal({"1:30-A5"}, Wire(Sub() Click(p.btnSendIO)))
+            p.tbDigitalIO.Text = "1."
+            p.txtDebug.Clear()
+            Assert.Empty(Wire(Sub() Click(p.btnSendIO)))
+            Assert.Contains("[IOBoardPanel BtnSendIO] Send IO Failed", p.txtDebug.Text)
             p.rb1On.Checked = True
             p.rb2Off.Checked = True
             p.rb3NoChange.Checked = True
@@ -636,7 +658,7 @@ Public Class IOBoardPanelTests
     End Sub
 
     <Fact>
-    Public Sub CalibrationCancelledLeavesTheEntryAndThePanel()
+    Public Sub CalibrationCancelledOrFailedLeavesTheEntryAndThePanel()
         UI.Run(Sub()
             Dim frm As FrmMain = UI.Loaded()
             Dim p As IOBoardPanel = Panel(1)
@@ -645,6 +667,10 @@ Public Class IOBoardPanelTests
                 Dim cal As IOB_Calibration = FrmMain.myApp.Devices.IOBoards(0).IOBoard_Calibration
                 Assert.Equal({0.001F, 0.001F, 0.01F}, {cal.Voltages.Channel(0).ScaleFactor, cal.Voltages.Channel(8).ScaleFactor, cal.ScaleFactor.sink_current.scale})
                 Assert.Equal(0.001F, p.fScaleFactor(8))
+                ' No voltage entered for channel 9: the calibration stops there and stores no 0 scale.
+                Calibrate(p, False, entry:=Function(ch) If(ch = "9", "", ch))
+                cal = FrmMain.myApp.Devices.IOBoards(0).IOBoard_Calibration
+                Assert.Equal({0.0002F, 0.001F}, {cal.Voltages.Channel(7).ScaleFactor, cal.Voltages.Channel(8).ScaleFactor})
             Finally
                 Reload(frm)
             End Try
@@ -896,9 +922,10 @@ Public Class IOBoardPanelTests
 
     ''' <summary>
     ''' Runs the panel's calibration window: each voltage prompt is answered with the channel's
-    ''' number in volts, the resistor with 250 ohm, then Use New Values. Returns the prompts.
+    ''' number in volts (or what entry gives for it), the resistor with 250 ohm, then Use New
+    ''' Values. Returns the prompts.
     ''' </summary>
-    Private Shared Function Calibrate(ByVal p As IOBoardPanel, ByVal full As Boolean, Optional ByVal keep As Boolean = True) As List(Of String)
+    Private Shared Function Calibrate(ByVal p As IOBoardPanel, ByVal full As Boolean, Optional ByVal keep As Boolean = True, Optional ByVal entry As Func(Of String, String) = Nothing) As List(Of String)
         Dim prompts As New List(Of String)
         Dim stage As Integer
         Dim tmr As New Windows.Forms.Timer With {.Interval = 50}
@@ -923,7 +950,8 @@ Public Class IOBoardPanelTests
                 f.btnResistorOk.PerformClick()
             ElseIf f.btnCalOK.Visible Then
                 If prompts.LastOrDefault() <> f.lblVALPrompt.Text Then prompts.Add(f.lblVALPrompt.Text)
-                If f.tbPrompt.Visible Then f.tbPrompt.Text = Regex.Match(f.lblVALPrompt.Text, "#(\d+)").Groups(1).Value
+                Dim ch As String = Regex.Match(f.lblVALPrompt.Text, "#(\d+)").Groups(1).Value
+                If f.tbPrompt.Visible Then f.tbPrompt.Text = If(entry Is Nothing, ch, entry(ch))
                 f.btnCalOK.PerformClick()
             End If
         End Sub

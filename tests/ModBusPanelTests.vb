@@ -64,7 +64,7 @@ Public Class ModBusPanelTests : Implements IDisposable
                    Dim frm As FrmMain = UI.Loaded()
                    Dim port As Integer = FreePort()
                    Dim xml As String = Path.Combine(Path.GetTempPath(), "CalvaVanNoModbus.xml")
-                   File.WriteAllText(xml, Text.RegularExpressions.Regex.Replace(File.ReadAllText(UI.SampleXml), "150[23]", port.ToString()))
+                   File.WriteAllText(xml, Text.RegularExpressions.Regex.Replace(File.ReadAllText(UI.SampleXml), "150[23]|6002", port.ToString()))
                    Try
                        Dim log As String = Logged(Sub()
                                                       frm.Tabs.SelectedIndex = 0 : frm.txtFileName.Text = xml
@@ -87,6 +87,12 @@ Public Class ModBusPanelTests : Implements IDisposable
                            Assert.Contains("cannot WriteSingleRegister - NOT_CONNECTED", log)
                            Assert.DoesNotContain("[ModBusPanel", log)
                        Next
+                       ' Board 2 does not answer either: its command gives up and says so.
+                       Dim io As IOBoardPanel = DirectCast(frm.Tabs.TabPages(2).Controls(0), IOBoardPanel)
+                       frm.Tabs.SelectedIndex = 2 : io.tcIOBoard.SelectedTab = io.tpAuxCont
+                       io.tbDigitalIO.Text = "A5"
+                       io.btnSendIO.PerformClick()
+                       Assert.Contains("[IOBoardPanel EchoResend] Board 2 did not answer after 5 resends", io.txtDebug.Text)
                    Finally
                        frm.Tabs.SelectedIndex = 0 : frm.txtFileName.Text = UI.SampleXml
                        frm.btnXMLInit.PerformClick()
