@@ -53,9 +53,11 @@ Public Class Cls_ModBus : Implements IDisposable
         Dim error_code As Result
         Initialize = True
         Try
-            ' Re-initializing closes the previous connection before a new control replaces it.
-            If m_blnInit Then
+            ' Re-initializing closes and disposes the previous control before a new one replaces
+            ' it, whether or not its device check passed.
+            If MODBUS_OBJ IsNot Nothing Then
                 CloseConnection()
+                MODBUS_OBJ.Dispose()
             End If
             MODBUS_OBJ = New WSMBTControl
             MODBUS_OBJ.LicenseKey("XXXX-XXXX-XXXX-XXXX-XXXX-XXXX")
@@ -109,7 +111,7 @@ Public Class Cls_ModBus : Implements IDisposable
 
     ''' <summary>
     ''' Returns True when any fault bit is set in input registers 0 and 1. A read error is logged
-    ''' and gives False.
+    ''' and also gives True, since the board could not be checked.
     ''' </summary>
     Private Function CheckForErrorsIO() As Boolean
         Dim IO_Faults As Boolean
@@ -155,6 +157,7 @@ Public Class Cls_ModBus : Implements IDisposable
                 IO_Faults = False
             End If
         Catch ex As Exception
+            IO_Faults = True
             Logging.LogError("(cls_ModBus) CheckForErrorsIO: " & ex.Message & "  Line#: " & Right(ex.StackTrace, 4), False)
         End Try
         Return IO_Faults
@@ -258,7 +261,7 @@ Public Class Cls_ModBus : Implements IDisposable
                 CheckErrorsVolt = False
             End If
         Catch ex As Exception
-            CheckErrorsVolt = False
+            CheckErrorsVolt = True
             Logging.LogError("cls_ModBus) CheckErrorsVolt: " & ex.Message & "  Line#: " & Right(ex.StackTrace, 3), False)
         End Try
     End Function
@@ -309,9 +312,8 @@ Public Class Cls_ModBus : Implements IDisposable
                 error_code = MODBUS_OBJ.ReadInputRegisters(1, 3, 8, iReadings)
                 If error_code <> Result.NO_ERROR Then
                     Logging.LogError("(cls_ModBus) GetVoltStatus ReadInputRegisters Error - " & error_code.ToString, False)
+                    Return False
                 End If
-                ' After a failed read these still take the array contents and the function still
-                ' returns True.
                 Channel1 = iReadings(0) And &H3
                 Channel2 = iReadings(1) And &H3
                 Channel3 = iReadings(2) And &H3

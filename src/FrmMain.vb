@@ -306,6 +306,8 @@ Public Class FrmMain
 
         Catch ex As Exception
             Logging.LogError("[frmMain btnXMLInit] Load XML:" & ex.Message, False)
+            ' Layout resumes also when loading stops part way.
+            Me.ResumeLayout()
         End Try
     End Sub
     Private Sub Tabs_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Tabs.KeyDown

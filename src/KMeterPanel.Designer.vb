@@ -323,6 +323,7 @@ Partial Class KMeterPanel
         Me.tpAirBag.Controls.Add(Me.lblAirbagBank)
         Me.tpAirBag.Controls.Add(Me.cbABCard)
         Me.tpAirBag.Controls.Add(Me.lblABCard)
+        Me.tpAirBag.Controls.Add(Me.Label3)
         Me.tpAirBag.Location = New System.Drawing.Point(4, 22)
         Me.tpAirBag.Name = "tpAirBag"
         Me.tpAirBag.Padding = New System.Windows.Forms.Padding(3)

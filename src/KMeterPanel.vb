@@ -83,7 +83,8 @@ Public Class KMeterPanel
     End Sub
 
     Private Sub BtnInitialize_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnInitialize.Click
-        tbControls.Enabled = True
+        ' The tabs open only once the meter is set up below.
+        tbControls.Enabled = False
         Try
             ' Each Initialize replaces the meter object, and WithEvents moves the DebugMsg and
             ' EventMsgIn handlers to the new instance.
@@ -207,7 +208,9 @@ Public Class KMeterPanel
             btnReadShunt.Enabled = True
 
         Catch ex As Exception
-
+            ' A reading that is not a number leaves the ohms blank; Read can be tried again.
+            Logging.LogError("[KMeterPanel btnReadShunt]: " & ex.Message, False)
+            btnReadShunt.Enabled = True
         End Try
 
     End Sub

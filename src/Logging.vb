@@ -4,15 +4,13 @@ Imports System.Threading
 <System.Runtime.InteropServices.ComVisible(False)>
 Module Logging
 
-    Private LogSync As New Object
-    Private Const dateFormat As String = "yyyy-MM-dd hh:mm:ss.fff"
+    ' One lock for the whole run, so every writer enters and exits the same object.
+    Private ReadOnly LogSync As New Object
+    Private Const dateFormat As String = "yyyy-MM-dd HH:mm:ss.fff"
     Private DelegateOutput As UpdateDialogDelegate
 
     Public Sub InitLoggingDelegate(ByVal inDelegate As UpdateDialogDelegate)
         DelegateOutput = inDelegate
-        'create a new thread sync object for each run to prevent us from getting
-        'locked via a run gets killed, and then this run leaves a lock behind
-        LogSync = New Object
     End Sub
     ''' <summary>
     ''' Later calls still write to the files but show nothing.

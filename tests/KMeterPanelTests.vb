@@ -9,6 +9,7 @@ Public Class KMeterPanelTests
                    Press(kp.btnInitialize)
                    Assert.Equal("Failed to Initialize Meter, check communications", Last(kp))
                    Assert.True(kp.btnInitialize.Enabled)
+                   Assert.False(kp.tbControls.Enabled)
                    kp.RemotePort = port
                    kp.cbVerbose.Checked = True
                    Press(kp.btnInitialize)
@@ -136,6 +137,7 @@ Public Class KMeterPanelTests
                       kp.cbABBankID.Text = "5"
                       Assert.Single(UI.Answer(Sub() Press(kp.btnReadShunt)))
                       Assert.Equal("", kp.lblABVal.Text)
+                      Assert.True(kp.btnReadShunt.Enabled)
                       Press(kp.btnABClear)
                       Assert.Equal("", kp.lblOHMReading.Text)
                   End Sub)

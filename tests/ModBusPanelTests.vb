@@ -167,6 +167,7 @@ Public Class ModBusPanelTests : Implements IDisposable
                            Assert.False(failed.Initialize(Dev(FreePort(), micro:=True)))
                            Assert.Contains("CheckErrorsVolt ReadInputRegisters Error - NOT_CONNECTED", Logged(Sub() Assert.True(failed.CheckErrorsVolt(status))))
                            Assert.Equal("Modbus Channel Status read failed - NOT_CONNECTED", status)
+                           Assert.False(failed.GetVoltStatus(s(0), s(1), s(2), s(3), s(4), s(5), s(6), s(7)))
                        End Using
 
                        ' isVolt boards report In Range without a read.
@@ -192,6 +193,12 @@ Public Class ModBusPanelTests : Implements IDisposable
                        r.Regs(0) = &H7FFES : r.Regs(1) = &HFFF8S
                        Assert.True(mb.Initialize(d))
                        Assert.True(mb.IsInitialized)
+                       ' A board that connects but does not answer the fault read is not initialized.
+                       r.Mute = True
+                       Assert.Contains("CheckForErrorsIO  Error - NOT_CONNECTED", Logged(Sub() Assert.True(mb.Initialize(d))))
+                       Assert.False(mb.IsInitialized)
+                       r.Mute = False
+                       Assert.True(mb.Initialize(d))
                        ' The responder's coils stay off whatever is written.
                        Assert.True(mb.Output("0000"))
                        Assert.False(mb.Output("1"))
@@ -254,9 +261,10 @@ Public Class ModBusPanelTests : Implements IDisposable
     End Function
 
     ' A Modbus TCP device on a free loopback port: reads give Regs (registers) or all bits off
-    ' (coils, inputs); writes are acknowledged but not kept.
+    ' (coils, inputs); writes are acknowledged but not kept. Mute drops each request's connection.
     Private NotInheritable Class Responder : Implements IDisposable
         Public ReadOnly Regs(63) As Short, Port As Integer
+        Public Mute As Boolean
         Private ReadOnly m_Listener As New TcpListener(Net.IPAddress.Loopback, 0)
 
         Public Sub New()
@@ -281,6 +289,7 @@ Public Class ModBusPanelTests : Implements IDisposable
                         Dim head() As Byte = rd.ReadBytes(7)
                         If head.Length < 7 Then Exit Do
                         Dim pdu() As Byte = rd.ReadBytes(head(4) * 256 + head(5) - 1)
+                        If Mute Then Exit Do
                         Dim addr As Integer = pdu(1) * 256 + pdu(2), qty As Integer = pdu(3) * 256 + pdu(4)
                         Dim resp As New List(Of Byte)
                         Select Case pdu(0)
