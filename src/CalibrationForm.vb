@@ -29,7 +29,7 @@ Public Class CalibrationForm
     Dim blnCALStateDone As Boolean
     Public Property BoardID As Integer
 
-#Region "Properites"
+#Region "Properties"
     Public Property IO_Settings() As IOB_Calibration
         Get
             Return myCurrent
@@ -162,13 +162,10 @@ Public Class CalibrationForm
     Private Sub BtnQuickCal_Click(sender As Object, e As EventArgs) Handles btnQuickCal.Click
         Dim TempSlope As Double
         Dim TempOffset As Integer
-        Dim BoardIOB As Integer
         Dim count As Integer
         Try
             btnQuickCal.Visible = False
             btnFullCal.Visible = False
-            BoardID = BoardID
-            BoardIOB = BoardID
             CalCancel = False
             count = 0
             QueryUser("Ensure that the all terminals on the board our clear", False)
@@ -185,16 +182,16 @@ Public Class CalibrationForm
                             myCurrent.Voltages.Channel(Index).ScaleFactor = TempSlope
                             myCurrent.Voltages.Channel(Index).Offset = TempOffset
                         Next
-                        FrmMain.M_IOBoard.NOBiasAllChannels(BoardIOB)
+                        FrmMain.M_IOBoard.NOBiasAllChannels(BoardID)
                         ' QueryUserResistor returns False on cancel, so a cancelled resistor
                         ' prompt is logged here. The resistor Cancel button also sets CalCancel,
                         ' which ends the loop.
                         If QueryUserResistor(True) = False Then LogError("Error in querying user resistor", False)
                         If ResOkay Then
-                            FrmMain.M_IOBoard.NOBiasAllChannels(BoardIOB)
+                            FrmMain.M_IOBoard.NOBiasAllChannels(BoardID)
                             Pause(100)
                             If Not GetCurrentSinkSource() Then LogError("Error in getting current sink source", False)
-                            FrmMain.M_IOBoard.BiasBoard(BoardIOB, BoardBiases.GVBias, 1)
+                            FrmMain.M_IOBoard.BiasBoard(BoardID, BoardBiases.GVBias, 1)
                             Pause(100)
                             Exit While
                         End If
@@ -228,14 +225,11 @@ Public Class CalibrationForm
     Private Sub BtnFullCal_Click(sender As Object, e As EventArgs) Handles btnFullCal.Click
         Dim TempSlope As Double
         Dim TempOffset As Integer
-        Dim BoardIOB As Integer
         Dim count As Integer
 
         Try
             btnQuickCal.Visible = False
             btnFullCal.Visible = False
-            BoardID = BoardID
-            BoardIOB = BoardID
             CalCancel = False
             count = 0
             QueryUser("Ensure that the all terminals on the board our clear", False)
@@ -247,14 +241,14 @@ Public Class CalibrationForm
                     If count = 0 Then Channel1_VBIAS = CSng(tbPrompt.Text)
                     count += 1
                     If count = 32 Then
-                        FrmMain.M_IOBoard.NOBiasAllChannels(BoardIOB)
+                        FrmMain.M_IOBoard.NOBiasAllChannels(BoardID)
                         If QueryUserResistor(True) = False Then LogError("Error in querying user resistor", False)
 
                         If ResOkay Then
-                            FrmMain.M_IOBoard.NOBiasAllChannels(BoardIOB)
+                            FrmMain.M_IOBoard.NOBiasAllChannels(BoardID)
                             Pause(100)
                             If Not GetCurrentSinkSource() Then LogError("Error in getting current sink source", False)
-                            FrmMain.M_IOBoard.BiasBoard(BoardIOB, BoardBiases.GVBias, 1)
+                            FrmMain.M_IOBoard.BiasBoard(BoardID, BoardBiases.GVBias, 1)
                             Pause(100)
                         End If
                         Exit While
@@ -394,7 +388,7 @@ Public Class CalibrationForm
 
     Private Function GetCurrentSinkSource() As Boolean
         Dim X As Integer
-        Dim Timeoutcount As Integer = 0
+        Dim timeoutCount As Integer = 0
         ' Failures after this point either return False explicitly or are set to False in the
         ' Catch.
         GetCurrentSinkSource = True
@@ -412,8 +406,8 @@ Public Class CalibrationForm
             For X = 11 To 15
                 CalSTATE = X
                 If Not WaitForSinkSource() Then
-                    If CalCancel = False And Timeoutcount < 5 Then
-                        Timeoutcount += 1
+                    If CalCancel = False And timeoutCount < 5 Then
+                        timeoutCount += 1
                         X -= 1
                     Else
                         lblVALPrompt.Text = "Board Failed to respond getting sink offset"
@@ -437,10 +431,10 @@ Public Class CalibrationForm
             For X = 16 To 20
                 CalSTATE = X
                 If Not WaitForSinkSource() Then
-                    ' Timeoutcount carries over from the offset loop, so both phases together
+                    ' timeoutCount carries over from the offset loop, so both phases together
                     ' allow five retries.
-                    If CalCancel = False And Timeoutcount < 5 Then
-                        Timeoutcount += 1
+                    If CalCancel = False And timeoutCount < 5 Then
+                        timeoutCount += 1
                         X -= 1
                     Else
                         lblVALPrompt.Text = "Board Failed to respond getting GVBias sink offset"

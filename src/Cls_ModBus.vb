@@ -541,9 +541,7 @@ Public Class Cls_ModBus : Implements IDisposable
                 Throw New Exception("(cls_ModBus) SetVoltRanges WriteMultipleRegisters Error - " & error_code.ToString)
             End If
             Call Systime.Pause(100)
-            ' SetVoltRanges is still False here, so this returns True. Any failure goes through
-            ' the Catch and leaves False.
-            Return Not SetVoltRanges
+            Return True
         Catch ex As Exception
             Logging.LogError("(cls_ModBus) SetVoltRanges: " & ex.Message & "  Line#: " & Right(ex.StackTrace, 3), False)
         End Try

@@ -74,8 +74,7 @@ Public Class FrmMain
                 Next
             End If
             If myApp.Devices.IOBoards.Count > 0 Then
-                Dim iCnt As Integer = myApp.Devices.IOBoards.Count
-                For Ix = 1 To iCnt
+                For Ix = 1 To myApp.Devices.IOBoards.Count
                     ' Board numbers run 1 to Count, unlike the 0-based list. A zero return
                     ' triggers a single ResendLast for that board.
                     If M_IOBoard.StopVoltage(Ix, 1) = 0 Then
@@ -114,8 +113,7 @@ Public Class FrmMain
     Public Sub StopVoltage()
 
         If IOPanels.Count > 0 Then
-            Dim iCnt As Integer = IOPanels.Count
-            For Ix = 1 To iCnt
+            For Ix = 1 To IOPanels.Count
                 If M_IOBoard.StopVoltage(Ix, 1) = 0 Then
                     'Resend
                     M_IOBoard.ResendLast(Ix)
@@ -217,7 +215,7 @@ Public Class FrmMain
                         For Ix = 0 To .IOBoards.Count - 1
                             'a.  Update Properties and Data as needed.
                             IPData = .IOBoards(Ix).pIOBoardCOMNode.IP
-                            IP = String.Join(".", IPData.pIP1, IPData.pIP2, IPData.pIP3, IPData.pIP4)
+                            IP = String.Join(".", IPData.IP1, IPData.IP2, IPData.IP3, IPData.IP4)
                             TabPage = New TabPage(String.Format("IOBoard {0}", Ix + 1))
                             Tabs.TabPages.Add(TabPage)
 
@@ -266,7 +264,7 @@ Public Class FrmMain
                         TabPage = New TabPage(String.Format("ModBus {0}", Ix + 1))
                         Tabs.TabPages.Add(TabPage)
 
-                        IP = String.Join(".", IPData.IP1, IPData.IP2, IPData.pIP3, IPData.IP4)
+                        IP = String.Join(".", IPData.IP1, IPData.IP2, IPData.IP3, IPData.IP4)
                         Dim ModBusP As ModBusPanel
                         ModBusP = New ModBusPanel() With {.Name = String.Format("ModBus{0}", Ix), .Location = New Point(0, 0), .Dock = DockStyle.Fill, .Visible = True}
 

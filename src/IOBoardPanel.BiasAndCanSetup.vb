@@ -1,9 +1,7 @@
 Option Compare Text
 
-Imports CalvaVan.IOBoardDebugger
 Imports Utils
 Imports IOBoard2
-Imports IOBoard2.IOBoard
 
 Partial Public Class IOBoardPanel
     Inherits System.Windows.Forms.UserControl
@@ -12,14 +10,11 @@ Partial Public Class IOBoardPanel
     '--------------------- BTN SOFT-RESET X --------------------------
     Private Sub BtnSoftReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSoftReset.Click
         Try
-            Dim c As Object
-            Dim i As Object
-            Dim t As Object
-            Dim an As Object
+            Dim c As Integer
             ' The board is reset before the fields are cleared, so the fields are cleared only
             ' once SoftReset has returned.
             btnSoftReset.Enabled = False
-            '´¯ú'SoftReset the board
+            'SoftReset the board
             FrmMain.M_IOBoard.SoftReset(Board)
             'Clear all channels' bias
             For c = 0 To UBound(m_cbChannelBias)
@@ -251,19 +246,19 @@ Partial Public Class IOBoardPanel
             ' built from a string.
             If (Len(strStatus) = 0 Or strStatus = Nothing) Then strStatus = ""
 
-            '¯úµCan traffic
+            'Can traffic
             If lvCanTraffic.Items.Count > 200 Then lvCanTraffic.Items.RemoveAt(0)
 
             ' TX rows keep the ID and timestamp as given and have no status column. RX rows pass
             ' every field through DisplayHexString and always add a status column.
             If blnTx Then
-                '¯úAdd the CAN record
+                'Add the CAN record
                 itmX = lvCanTraffic.Items.Add("TX")
                 itmX.SubItems.Add(CanID)
                 itmX.SubItems.Add(strTimeStamp)
                 itmX.SubItems.Add(InsertDelimToHexString("-", strData))
             Else
-                '¯úAdd the CAN record
+                'Add the CAN record
                 If bln29Bit = True Then
                     itmX = lvCanTraffic.Items.Add("RX29")
                 Else
@@ -275,7 +270,7 @@ Partial Public Class IOBoardPanel
                 itmX.SubItems.Add(DisplayHexString(strData, 0, 0))
                 itmX.SubItems.Add(DisplayHexString(strStatus, False))
             End If
-            '¯úMove the slider to the end
+            'Move the slider to the end
             itmX.EnsureVisible()
         Catch ex As Exception
             LogIOError(Nothing, _
@@ -290,16 +285,16 @@ Partial Public Class IOBoardPanel
 
             If (Len(strStatus) = 0 Or strStatus = Nothing) Then strStatus = ""
 
-            '¯úµCan traffic
+            'Can traffic
             If lvFDTraffic.Items.Count > 200 Then lvFDTraffic.Items.RemoveAt(0)
             If blnTx Then
-                '¯úAdd the CAN record
+                'Add the CAN record
                 itmX = lvFDTraffic.Items.Add("TX")
                 itmX.SubItems.Add(CanID)
                 itmX.SubItems.Add(strTimeStamp)
                 itmX.SubItems.Add(InsertDelimToHexString("-", strData))
             Else
-                '¯úAdd the CAN record
+                'Add the CAN record
                 If bln29Bit = True Then
                     itmX = lvFDTraffic.Items.Add("RX29")
                 Else
@@ -310,7 +305,7 @@ Partial Public Class IOBoardPanel
                 itmX.SubItems.Add(DisplayHexString(strData, 0, 0))
                 itmX.SubItems.Add(DisplayHexString(strStatus, False))
             End If
-            '¯úMove the slider to the end
+            'Move the slider to the end
             itmX.EnsureVisible()
         Catch ex As Exception
             LogIOError(Nothing, "[IOBoardPanel AddCanMessage] : Error in trying to add CAN message: " & Err.Description, False)
@@ -329,7 +324,6 @@ Partial Public Class IOBoardPanel
         Try
             Dim bln29Bit As Boolean
             Dim inSlot As Int16
-            Dim inCanMsgLen As Int16
             Dim strCanID As String
             Dim strCanData As String
             Dim strCANStatus As String
@@ -363,7 +357,7 @@ Partial Public Class IOBoardPanel
 
                 strCANStatus = Mid(strData, 17, 2)
 
-                '¯úAdd the CAN record
+                'Add the CAN record
                 AddCanMessage(False, strCanID, strTimeStamp, strCanData, strCANStatus, bln29Bit)
             End If
 
@@ -381,7 +375,6 @@ Partial Public Class IOBoardPanel
         Try
             Dim bln29Bit As Boolean
             Dim iMsgLen As Integer
-            Dim inCanMsgLen As Int16
             Dim strCanID As String
             Dim strCanData As String
             Dim strCANStatus As String
@@ -413,7 +406,7 @@ Partial Public Class IOBoardPanel
 
                 strCANStatus = Mid(strData, 11 + iMsgLen, 2)
 
-                '¯úAdd the FDCAN record
+                'Add the FDCAN record
                 AddFDCanMessage(False, strCanID, strTimeStamp, strCanData, strCANStatus, bln29Bit)
             End If
 
@@ -428,10 +421,10 @@ Partial Public Class IOBoardPanel
         ' Option Compare Text makes the J1850 match case-insensitive. That mode always sends 0 as
         ' its last argument, whatever the flow-control box says.
         Try
-            '¯úSet the pacing and flow control
+            'Set the pacing and flow control
             If cboCANMode.Text = "J1850" Then
                 'Auto-starts at Slot 0
-                '¯úSet the communication mode
+                'Set the communication mode
                 FrmMain.M_IOBoard.ConfigureCommunications(Board, IOBoardConstants.COMModes.J1850, 0)
             Else
                 ' The selected index itself is sent as the communication mode, so the order of the
@@ -554,7 +547,7 @@ Partial Public Class IOBoardPanel
             Dim bufDisplay As New BufferDisplay(cboCANBuffer.Items.Count, False)
             Dim inSlot As Int16
 
-            '¯úGet the frmMain display buffer
+            'Get the frmMain display buffer
             inSlot = cboCANBuffer.Text
             bufDisplay.Display(inSlot, Board, False)
 
@@ -572,7 +565,7 @@ Partial Public Class IOBoardPanel
             Dim bufDisplay As New BufferDisplay(cboFDCANBuffer.Items.Count, True)
             Dim inSlot As Int16
 
-            '¯úGet the frmMain display buffer
+            'Get the frmMain display buffer
             inSlot = cboFDCANBuffer.Text
             bufDisplay.Display(inSlot, Board, True)
         Catch ex As Exception
@@ -662,7 +655,7 @@ Partial Public Class IOBoardPanel
                 lstDisplay.Items.Add("TX ID: " & inCanMsg.strTXID)
             End If
 
-            '¯úDisplay the Data inserting dash delimiters
+            'Display the Data inserting dash delimiters
             lstDisplay.Items.Add(String.Format("Msg: {0}", InsertDelimToHexString("-", inCanMsg.strMsg)))
 
             'Message Scheduled and Slot number

@@ -1,15 +1,11 @@
 <System.Runtime.InteropServices.ComVisible(False)> _
 Public Module Systime
     Public Function GetTime() As Integer
-        Dim time As Integer = Environment.TickCount
-
-        Return time
+        Return Environment.TickCount
     End Function
 
     Public Function ElapsedTime(ByVal PreviousTime As Integer) As Integer
-        Dim time As Integer = Environment.TickCount - PreviousTime 'number of milliseconds that have elapsed since the system last started, up through about 24.9 days in a form of a 32-bit signed integer.
-
-        Return time
+        Return Environment.TickCount - PreviousTime 'number of milliseconds that have elapsed since the system last started, up through about 24.9 days in a form of a 32-bit signed integer.
     End Function
 
     Public Sub Pause(ByVal Wait As Integer)

@@ -394,7 +394,7 @@ Public Class frmCanMsgAdd
     Private Shared Sub HandleHexInput(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles tbCan7.KeyPress, tbCan5.KeyPress, tbCan6.KeyPress, tbCan4.KeyPress, tbCan3.KeyPress, tbCan2.KeyPress, tbCan1.KeyPress, tbCan0.KeyPress
         ' IsHexDigit allows 0-f
         ' Allow the period for aliasing, and allow backspace for fixing mistakes
-        e.Handled = Not Uri.IsHexDigit(e.KeyChar) AndAlso e.KeyChar <> "."c AndAlso e.KeyChar <> CChar(ChrW(&H8))
+        e.Handled = Not Uri.IsHexDigit(e.KeyChar) AndAlso e.KeyChar <> "."c AndAlso e.KeyChar <> ControlChars.Back
     End Sub
 
     ''' <summary>

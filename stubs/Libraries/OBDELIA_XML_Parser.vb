@@ -205,7 +205,7 @@ Namespace OBDELIA_XML_Parser
         End Class
 
         ''' <summary>
-        ''' An IPv4 address, one number a part (IP1 to IP4, also read as pIP1 to pIP4), and its ports.
+        ''' An IPv4 address, one number a part (IP1 to IP4), and its ports.
         ''' </summary>
         Public Class IPAddress
             Public IP1 As Integer
@@ -214,39 +214,6 @@ Namespace OBDELIA_XML_Parser
             Public IP4 As Integer
             Public LocalPort As Integer
             Public RemotePort As Integer
-
-            Public Property pIP1 As Integer
-                Get
-                    Return IP1
-                End Get
-                Set(ByVal value As Integer)
-                    IP1 = value
-                End Set
-            End Property
-            Public Property pIP2 As Integer
-                Get
-                    Return IP2
-                End Get
-                Set(ByVal value As Integer)
-                    IP2 = value
-                End Set
-            End Property
-            Public Property pIP3 As Integer
-                Get
-                    Return IP3
-                End Get
-                Set(ByVal value As Integer)
-                    IP3 = value
-                End Set
-            End Property
-            Public Property pIP4 As Integer
-                Get
-                    Return IP4
-                End Get
-                Set(ByVal value As Integer)
-                    IP4 = value
-                End Set
-            End Property
         End Class
 
         Public Class IOBoardCOMNode
