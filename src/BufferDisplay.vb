@@ -38,15 +38,14 @@ Public Class BufferDisplay
 
     Private Sub ShowBuffer(ByVal intSlot As Int16, Optional ByVal isFDCAN As Boolean = False)
 
-        Dim m_CAN, m_popCAN As IOBoard2.CANmsg
+        Dim peekMsg As IOBoard2.CANmsg
         Dim lngNumber As Integer
         Dim intCount As Short
 
         Dim strCAN() As String
         Dim IOBoard As IOBoard2.IOBoard2 = FrmMain.M_IOBoard
 
-        m_CAN = Nothing
-        m_popCAN = Nothing
+        peekMsg = Nothing
         lngNumber = 0
         intCount = 0
         strCAN = Nothing
@@ -76,13 +75,13 @@ Public Class BufferDisplay
             ' If BufferCount fails, intCount stays 0, so nothing is peeked and Pop stays disabled.
             If intCount > 0 Then
 
-                If IOBoard.PeekBufferData(m_Board, m_CanID, m_CAN, isFDCAN) Then
+                If IOBoard.PeekBufferData(m_Board, m_CanID, peekMsg, isFDCAN) Then
 
                     lblPeek.Text = "Peeked Item: " + CType(Now, String)
 
                     ' One list row per line of the message text. Split always returns at least one
                     ' element, so the loop runs at least once.
-                    strCAN = Split(m_CAN.ToString, vbNewLine)
+                    strCAN = Split(peekMsg.ToString, vbNewLine)
 
                     For lngNumber = 0 To UBound(strCAN)
 
@@ -90,7 +89,7 @@ Public Class BufferDisplay
 
                     Next lngNumber
 
-                    LBPeek.Items.Add("Status:  " + m_CAN.StatusDescription)
+                    LBPeek.Items.Add("Status:  " + peekMsg.StatusDescription)
 
                 Else
 
@@ -124,11 +123,11 @@ Public Class BufferDisplay
         ' The popped list was cleared above, so the label is reset to match.
         lblPop.Text = "Popped Item: N\A"
 
-        m_CAN = Nothing
+        peekMsg = Nothing
         IOBoard = Nothing
     End Sub
 
-    Private Sub TabControl1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles _
+    Private Sub TCBufferSelect_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles _
     TCBufferSelect.SelectedIndexChanged
         ShowBuffer(CType(TCBufferSelect.SelectedIndex + 1, Int16), m_IsCANFD)
 
@@ -138,15 +137,15 @@ Public Class BufferDisplay
     Private Sub btnPop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
     btnPop.Click
 
-        Dim m_CAN, m_popCAN As IOBoard2.CANmsg
+        Dim peekMsg, popMsg As IOBoard2.CANmsg
         Dim intCount As Short
         Dim intNumber As Integer
 
         Dim strCAN() As String
         Dim IOBoard As IOBoard2.IOBoard2 = FrmMain.M_IOBoard
 
-        m_CAN = Nothing
-        m_popCAN = Nothing
+        peekMsg = Nothing
+        popMsg = Nothing
         intCount = 0
         intNumber = 0
         strCAN = Nothing
@@ -163,11 +162,11 @@ Public Class BufferDisplay
                 ' whenever CheckBuffer4Data reports data, even if GetBufferData then fails.
                 intCount -= 1
 
-                If IOBoard.GetBufferData(m_Board, m_CanID, m_popCAN, m_IsCANFD) Then
+                If IOBoard.GetBufferData(m_Board, m_CanID, popMsg, m_IsCANFD) Then
 
                     lblPop.Text = "Popped Item: " + CType(Now, String)
 
-                    strCAN = Split(m_popCAN.ToString, vbNewLine)
+                    strCAN = Split(popMsg.ToString, vbNewLine)
 
                     For intNumber = 0 To UBound(strCAN)
 
@@ -175,7 +174,7 @@ Public Class BufferDisplay
 
                     Next intNumber
 
-                    LBPop.Items.Add("Status:  " + m_popCAN.StatusDescription)
+                    LBPop.Items.Add("Status:  " + popMsg.StatusDescription)
 
                 Else
 
@@ -188,11 +187,11 @@ Public Class BufferDisplay
             ' After a pop, the peek shows the new head of the buffer.
             If intCount > 0 Then
 
-                If IOBoard.PeekBufferData(m_Board, m_CanID, m_CAN, m_IsCANFD) Then
+                If IOBoard.PeekBufferData(m_Board, m_CanID, peekMsg, m_IsCANFD) Then
 
                     lblPeek.Text = "Peeked Item: " + CType(Now, String)
 
-                    strCAN = Split(m_CAN.ToString, vbNewLine)
+                    strCAN = Split(peekMsg.ToString, vbNewLine)
 
                     For intNumber = 0 To UBound(strCAN)
 
@@ -200,7 +199,7 @@ Public Class BufferDisplay
 
                     Next intNumber
 
-                    LBPeek.Items.Add("Status:  " + m_CAN.StatusDescription)
+                    LBPeek.Items.Add("Status:  " + peekMsg.StatusDescription)
 
                 Else
 
@@ -227,8 +226,8 @@ Public Class BufferDisplay
 
         End If
 
-        m_CAN = Nothing
-        m_popCAN = Nothing
+        peekMsg = Nothing
+        popMsg = Nothing
         IOBoard = Nothing
 
     End Sub

@@ -6,7 +6,6 @@ Imports IOBoard2
 Imports KeithleyMeter
 Imports Utils.Utils
 Imports System.IO.Ports
-Imports Microsoft.VisualBasic.PowerPacks.Vs
 
 Partial Public Class IOBoardPanel
     Inherits UserControl
@@ -443,10 +442,10 @@ Partial Public Class IOBoardPanel
         End Try
     End Sub
 
-    Private Sub BtnSendPlusWave_Click(sender As Object, e As EventArgs) Handles btnSendPlusTrain.Click
+    Private Sub BtnSendPulseTrain_Click(sender As Object, e As EventArgs) Handles btnSendPulseTrain.Click
         Try
             Try
-                btnSendPlusTrain.Enabled = False
+                btnSendPulseTrain.Enabled = False
                 ' The combo shows channels from 1, the board numbers them from 0, so "1" is sent
                 ' as channel 0.
                 FrmMain.M_IOBoard.FordPulseTrain(Board, CType(cboPTChannel.Text, Short) - 1)
@@ -455,7 +454,7 @@ Partial Public Class IOBoardPanel
             End Try
         Finally
             ' Finally re-enables the button even when the pulse train call throws.
-            btnSendPlusTrain.Enabled = True
+            btnSendPulseTrain.Enabled = True
         End Try
     End Sub
     Private Sub BtnPWStart_Click(sender As Object, e As EventArgs) Handles btnPWStart.Click
@@ -479,7 +478,7 @@ Partial Public Class IOBoardPanel
                 btnPWStart.Enabled = False
                 btnPWStop.Enabled = False
                 ' Stopping sends the same channel, bias and frequency with a duty cycle of 0.
-                FrmMain.M_IOBoard.PulseWave(Board, CType(cboPWChnl.Text, Short) - 1, cboPWBias.SelectedIndex, CType(0, Byte), CType(nudPWFreq.Value, Short))
+                FrmMain.M_IOBoard.PulseWave(Board, CType(cboPWChnl.Text, Short) - 1, cboPWBias.SelectedIndex, 0, CType(nudPWFreq.Value, Short))
             Catch ex As Exception
                 LogIOError(Nothing, "[IOBoardPanel btnPWStop] : Error trying to Stop a Pulse Wave " & Err.Description, False)
             End Try
@@ -543,11 +542,11 @@ Partial Public Class IOBoardPanel
         Try
             Dim trxid, canID, timeStamp, dataBytes, canStatus As String
             Dim sourceList As ListView
-            Dim tagClicked As Button = CType(sender, Button)
+            Dim btnClicked As Button = CType(sender, Button)
 
             ' One handler serves both save buttons. The sender's name chooses the list, and with
             ' Option Compare Text the name match ignores case.
-            If (tagClicked.Name = "btnSaveCANTraffic") Then sourceList = lvCanTraffic Else sourceList = lvFDTraffic
+            If (btnClicked.Name = "btnSaveCANTraffic") Then sourceList = lvCanTraffic Else sourceList = lvFDTraffic
 
             If (sourceList.Items.Count = 0) Then
                 MessageBox.Show("No data to save", "Sorry", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -557,30 +556,26 @@ Partial Public Class IOBoardPanel
             If (SaveDlg.ShowDialog() = Windows.Forms.DialogResult.OK) Then
                 If (SaveDlg.FileName <> String.Empty) Then
 
-                    Dim FILE_NAME As String = SaveDlg.FileName
-
-                    Dim TextLine As String = ""
-                    Dim objWriter As New System.IO.StreamWriter(FILE_NAME)
-                    TextLine = String.Format("TxRx{0}ID{1}TimeStamp{2}Data{3}Status", ControlChars.Tab, ControlChars.Tab, Space(15), Space(20))
-                    objWriter.WriteLine(TextLine)
+                    Dim objWriter As New System.IO.StreamWriter(SaveDlg.FileName)
+                    objWriter.WriteLine(String.Format("TxRx{0}ID{1}TimeStamp{2}Data{3}Status", ControlChars.Tab, ControlChars.Tab, Space(15), Space(20)))
                     objWriter.WriteLine("")
                     ' Each item has the text plus sub-items 1 to 3; TX rows have no status
                     ' column (sub-item 4) and are saved with an empty status.
                     For Each canLog As ListViewItem In sourceList.Items
-                        canID = String.Empty      'Clean the variables
-                        trxid = String.Empty
+                        trxid = String.Empty      'Clean the variables
+                        canID = String.Empty
                         timeStamp = String.Empty
                         dataBytes = String.Empty
                         canStatus = String.Empty
 
-                        If (Not String.IsNullOrEmpty(canLog.Text)) Then canID = canLog.Text
-                        If (Not String.IsNullOrEmpty(canLog.SubItems(1).Text)) Then trxid = canLog.SubItems(1).Text
+                        If (Not String.IsNullOrEmpty(canLog.Text)) Then trxid = canLog.Text
+                        If (Not String.IsNullOrEmpty(canLog.SubItems(1).Text)) Then canID = canLog.SubItems(1).Text
                         If (Not String.IsNullOrEmpty(canLog.SubItems(2).Text)) Then timeStamp = canLog.SubItems(2).Text
                         If (Not String.IsNullOrEmpty(canLog.SubItems(3).Text)) Then dataBytes = canLog.SubItems(3).Text
                         If (canLog.SubItems.Count > 4 AndAlso Not String.IsNullOrEmpty(canLog.SubItems(4).Text)) Then canStatus = canLog.SubItems(4).Text
 
                         ' Columns are separated by tabs, one line per list item, in list order.
-                        Dim line As String = canID & ControlChars.Tab & trxid & ControlChars.Tab & _
+                        Dim line As String = trxid & ControlChars.Tab & canID & ControlChars.Tab & _
                             timeStamp & ControlChars.Tab & dataBytes & ControlChars.Tab & canStatus
 
                         objWriter.WriteLine(line)

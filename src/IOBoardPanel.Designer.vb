@@ -290,7 +290,7 @@ Partial Class IOBoardPanel
         Me.gbFordPulseWave = Gb(tpAuxCont, "gbFordPulseWave", 3, 330, 440, 50, "Ford pulse train")
         Me.lblPWChannel = Lb(gbFordPulseWave, "lblPWChannel", 6, 18, 50, "Channel")
         Me.cboPTChannel = Cb(gbFordPulseWave, "cboPTChannel", 58, 18, 50, Nums(1, 32), "1")
-        Me.btnSendPlusTrain = Bt(gbFordPulseWave, "btnSendPlusTrain", 116, 17, 100, "Send")
+        Me.btnSendPulseTrain = Bt(gbFordPulseWave, "btnSendPulseTrain", 116, 17, 100, "Send")
         Me.gbControlRelay = Gb(tpAuxCont, "gbControlRelay", 446, 3, 436, 118, "Relays")
         Me.btnRelay = Lb(gbControlRelay, "btnRelay", 6, 14, 420, "Set each relay On, Off or No Change, then Send.")
         Me.lblRelay1 = Lb(gbControlRelay, "lblRelay1", 6, 38, 60, "Relay 1")
@@ -660,7 +660,7 @@ Partial Class IOBoardPanel
     Friend WithEvents gbFordPulseWave As System.Windows.Forms.GroupBox
     Friend WithEvents lblPWChannel As System.Windows.Forms.Label
     Friend WithEvents cboPTChannel As System.Windows.Forms.ComboBox
-    Friend WithEvents btnSendPlusTrain As System.Windows.Forms.Button
+    Friend WithEvents btnSendPulseTrain As System.Windows.Forms.Button
     Friend WithEvents btnGetVers As System.Windows.Forms.Button
     Friend WithEvents lblSourceLimit As System.Windows.Forms.Label
     Friend WithEvents tbSourceLim As System.Windows.Forms.TextBox

@@ -9,7 +9,7 @@ Partial Public Class IOBoardPanel
 
     Private Sub TbDigitalIO_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles tbDigitalIO.KeyPress
         ' Accepts only hex digits, '.' and backspace.
-        e.Handled = Not (Uri.IsHexDigit(e.KeyChar) OrElse e.KeyChar = "."c OrElse e.KeyChar = ChrW(8))
+        e.Handled = Not (Uri.IsHexDigit(e.KeyChar) OrElse e.KeyChar = "."c OrElse e.KeyChar = ControlChars.Back)
         btnSendIO.Enabled = (tbDigitalIO.Text.Length > 0)
     End Sub
 
@@ -21,31 +21,31 @@ Partial Public Class IOBoardPanel
         Try
             ' The controls are 1-based and the board is 0-based. A value below 1 overflows Byte
             ' and ends in the Catch.
-            Dim Num As Byte = Nudtriggernumber.Value - 1
+            Dim Num As Byte = nudTriggerNumber.Value - 1
             ' When nothing is selected, SelectedIndex is -1, so Type becomes 0.
-            Dim Type As Byte = CboTriggerType.SelectedIndex + 1
-            Dim Chan As Byte = Nudtriggerchannel.Value - 1
+            Dim Type As Byte = cboTriggerType.SelectedIndex + 1
+            Dim Chan As Byte = nudTriggerChannel.Value - 1
             Dim lvItem As ListViewItem = Nothing
-            Dim Data As String = Convert2Values(Tbtriggerdata.Text)
+            Dim Data As String = Convert2Values(tbTriggerData.Text)
             ' Any earlier row with the same trigger number is removed before setup, so each number
             ' is listed at most once. The row stays removed even if SetupTrigger fails.
-            For Each item As ListViewItem In Lvtrigger.Items
+            For Each item As ListViewItem In lvTrigger.Items
                 If CByte(item.Text) - 1 = Num Then
                     lvItem = item ' Found it
                     Exit For
                 End If
             Next
             If lvItem IsNot Nothing Then ' Remove the Old
-                Lvtrigger.Items.Remove(lvItem)
+                lvTrigger.Items.Remove(lvItem)
             End If
             If FrmMain.M_IOBoard.SetupTrigger(Board, Chan, Num, Type, Data) Then
                 ' Type 3 is sent to the board but never listed, so the row removed above is not
                 ' replaced.
                 If Type <> 3 Then
-                    lvItem = Lvtrigger.Items.Add(CStr(Num + 1))
+                    lvItem = lvTrigger.Items.Add(CStr(Num + 1))
                     lvItem.SubItems.Add(CStr(Chan + 1))
                     lvItem.SubItems.Add(CStr(Type))
-                    lvItem.SubItems.Add(Tbtriggerdata.Text)
+                    lvItem.SubItems.Add(tbTriggerData.Text)
                     lvItem.SubItems.Add("WAITING")
                 End If
             End If
@@ -55,7 +55,7 @@ Partial Public Class IOBoardPanel
     End Sub
 
     Private Sub BtnClearTrigger_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnClearTrigger.Click
-        For Each item As ListViewItem In Lvtrigger.Items
+        For Each item As ListViewItem In lvTrigger.Items
             item.SubItems(4).Text = "WAITING"
         Next
     End Sub
@@ -68,7 +68,7 @@ Partial Public Class IOBoardPanel
             ' code above 255, throws and is logged below.
             Dim intChan As Byte = CByte(AscW(strData.Chars(0))) + 1
             Dim intNum As Byte = CByte(AscW(strData.Chars(1))) + 1
-            For Each item As ListViewItem In Lvtrigger.Items
+            For Each item As ListViewItem In lvTrigger.Items
                 ' Option Compare Text also applies to these string comparisons.
                 If item.Text = CStr(intNum) And item.SubItems(1).Text = CStr(intChan) Then
                     item.SubItems(4).Text = "TRIGGERED"
@@ -101,9 +101,9 @@ Partial Public Class IOBoardPanel
 
     Private Sub btnSendRelay_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSendRelay.Click
         Try
-            Dim Relay1 As RadioButton = Panrelay1.Controls.OfType(Of RadioButton)().FirstOrDefault(Function(r) r.Checked)
-            Dim Relay2 As RadioButton = Panrelay2.Controls.OfType(Of RadioButton)().FirstOrDefault(Function(r) r.Checked)
-            Dim Relay3 As RadioButton = Panrelay3.Controls.OfType(Of RadioButton)().FirstOrDefault(Function(r) r.Checked)
+            Dim Relay1 As RadioButton = panRelay1.Controls.OfType(Of RadioButton)().FirstOrDefault(Function(r) r.Checked)
+            Dim Relay2 As RadioButton = panRelay2.Controls.OfType(Of RadioButton)().FirstOrDefault(Function(r) r.Checked)
+            Dim Relay3 As RadioButton = panRelay3.Controls.OfType(Of RadioButton)().FirstOrDefault(Function(r) r.Checked)
             Dim value As String = GetRadioValue(Relay1) + GetRadioValue(Relay2) + GetRadioValue(Relay3)
             FrmMain.M_IOBoard.SendRelayControl(Board, value)
         Catch ex As Exception
@@ -197,43 +197,43 @@ Partial Public Class IOBoardPanel
     Private Sub btnAddRXId_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAddRXId.Click
         Dim lvItem As New ListViewItem(txtTransmitId.Text)
         lvItem.SubItems.Add(txtRXId.Text)
-        Lvmffdlist.Items.Add(lvItem)
+        lvMFFDList.Items.Add(lvItem)
         btnConfigureRXId.Enabled = True
     End Sub
 
 
     Private Sub btnConfigureRXId_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnConfigureRXId.Click
         Dim List As String = ""
-        For Each lvItem As ListViewItem In Lvmffdlist.Items
+        For Each lvItem As ListViewItem In lvMFFDList.Items
             List += String.Format("{0}:{1},", lvItem.Text, lvItem.SubItems.Item(1).Text)
         Next
         ' Drops the trailing comma, so two rows give "7E0:7E8,7E1:7E9". An empty list makes
         ' Substring throw, which is why this button is only enabled while the list has rows.
         List = List.Substring(0, List.Length - 1)
         ' The transmit ID is taken from the text box as it is now, not from the list rows.
-        If Not FrmMain.M_IOBoard.ConfigureMFFDCAN(Board, Txttransmitid.Text, List) Then
+        If Not FrmMain.M_IOBoard.ConfigureMFFDCAN(Board, txtTransmitId.Text, List) Then
             EchoResend(Board)
         End If
     End Sub
 
 #End Region
 
-    Private Sub DeleteToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miDeleteItem.Click
-        For Each lvItem As ListViewItem In Lvmffdlist.SelectedItems
+    Private Sub MiDeleteItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miDeleteItem.Click
+        For Each lvItem As ListViewItem In lvMFFDList.SelectedItems
             lvItem.Remove()
         Next
         ' Keeps the configure button disabled whenever the list is empty.
-        btnConfigureRXId.Enabled = (Lvmffdlist.Items.Count > 0)
+        btnConfigureRXId.Enabled = (lvMFFDList.Items.Count > 0)
     End Sub
 
     Private Sub miClearList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miClearList.Click
-        Lvmffdlist.Items.Clear()
+        lvMFFDList.Items.Clear()
         btnConfigureRXId.Enabled = False
     End Sub
 
     Private Sub HandleMFTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtRXId.TextChanged, txtTransmitId.TextChanged
         ' Add needs both IDs to be non-empty.
-        btnAddRXId.Enabled = (Txtrxid.Text.Length > 0 AndAlso Txttransmitid.Text.Length > 0)
+        btnAddRXId.Enabled = (txtRXId.Text.Length > 0 AndAlso txtTransmitId.Text.Length > 0)
     End Sub
 
     Private Sub HandleMFValidated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtRXId.Validated, txtTransmitId.Validated
@@ -242,8 +242,8 @@ Partial Public Class IOBoardPanel
         tb.Text = LeftFillWithZeros(tb.Text, 8)
     End Sub
 
-    Private Sub ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miViewList.Click
-        Dim f = New ViewList(Lvmffdlist)
+    Private Sub MiViewList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miViewList.Click
+        Dim f = New ViewList(lvMFFDList)
         f.ShowDialog()
         f.Dispose()
     End Sub
@@ -270,7 +270,7 @@ Partial Public Class IOBoardPanel
             cboBias6.Items.Remove("N")
             cboBias7.Items.Remove("P")
             cboBias7.Items.Remove("N")
-            GbLowvoltageBoardChannels.Enabled = False
+            gbLowvoltageBoardChannels.Enabled = False
         Else
             btnPBias.Enabled = True
             btnNBias.Enabled = True
@@ -283,7 +283,7 @@ Partial Public Class IOBoardPanel
             cboBias5.Items.AddRange(New Object() {"P", "N"})
             cboBias6.Items.AddRange(New Object() {"P", "N"})
             cboBias7.Items.AddRange(New Object() {"P", "N"})
-            GbLowvoltageBoardChannels.Enabled = True
+            gbLowvoltageBoardChannels.Enabled = True
         End If
     End Sub
 End Class

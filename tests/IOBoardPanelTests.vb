@@ -502,7 +502,7 @@ Public Class IOBoardPanelTests
             Assert.Equal({"1:34-02-01-28-03-E8"}, Wire(Sub() Click(p.btnPWStart)))
             Assert.Equal({"1:34-02-01-00-03-E8"}, Wire(Sub() Click(p.btnPWStop)))
             p.cboPTChannel.Text = "5"
-            Assert.Equal({"1:35-04"}, Wire(Sub() Click(p.btnSendPlusTrain)))
+            Assert.Equal({"1:35-04"}, Wire(Sub() Click(p.btnSendPulseTrain)))
             p.cboPWChnl.Text = "x"
             p.txtDebug.Clear()
             Assert.Empty(Wire(Sub() Click(p.btnPWStart)))
