@@ -211,9 +211,9 @@ Public Class FrmMain
                         'Init Log
                         M_IOBoard.InitLog(Application.StartupPath, False)
 
-                        '5.   Loop And Add
+                        'Loop And Add
                         For Ix = 0 To .IOBoards.Count - 1
-                            'a.  Update Properties and Data as needed.
+                            'Update Properties and Data as needed.
                             IPData = .IOBoards(Ix).pIOBoardCOMNode.IP
                             IP = String.Join(".", IPData.IP1, IPData.IP2, IPData.IP3, IPData.IP4)
                             TabPage = New TabPage(String.Format("IOBoard {0}", Ix + 1))
@@ -234,10 +234,10 @@ Public Class FrmMain
                             strConProperties = String.Join(",", IPData.LocalPort, IPData.RemotePort, IPData.IP1, IPData.IP2, IPData.IP3, IPData.IP4, .IOBoards.Count)
 
 
-                            'c. AddBoard
+                            'AddBoard
                             If Ix = 0 Then
                                 'First card gets to initialize the UDP connection
-                                'd. First Board sets the mode. SO DO NOT RESET IT!
+                                'First Board sets the mode. SO DO NOT RESET IT!
                                 M_IOBoard.Init(CInt(.COMMode), strConProperties, .EchoMode, .ALMode, BufferMode.Enabled)
 
 
@@ -259,7 +259,7 @@ Public Class FrmMain
                 If .Modbus_ON And .ModbusDevs.Count > 0 Then
 
                     For Ix = 0 To .ModbusDevs.Count - 1
-                        'a.  Update Properties and Data as needed.
+                        'Update Properties and Data as needed.
                         IPData = .ModbusDevs(Ix).IP
                         TabPage = New TabPage(String.Format("ModBus {0}", Ix + 1))
                         Tabs.TabPages.Add(TabPage)
@@ -278,7 +278,7 @@ Public Class FrmMain
                     Next
                 End If
 
-                '6. Load KMmeter
+                'Load KMeter
                 If .KMeterON Then
                     TabPage = New TabPage("KMeter")
                     Tabs.TabPages.Add(TabPage)

@@ -21,10 +21,10 @@ Module Logging
     End Sub
 
     Public Sub LogEvent(ByVal strEvent As String, Optional ByVal fileOnly As Boolean = False)
-        Dim filoLog As FileInfo
+        Dim fileLog As FileInfo
         ' The path follows the current directory at each call, so changing it moves where entries
         ' go.
-        Dim strFolder As String = IO.Directory.GetCurrentDirectory & "\IODbg_Event.txt"
+        Dim strLogFile As String = IO.Directory.GetCurrentDirectory & "\IODbg_Event.txt"
         Dim bLockTaken = False
         Try
             ' Waits at most 5000 ms; if the lock is not taken, nothing reaches the file and the
@@ -33,12 +33,12 @@ Module Logging
             If bLockTaken Then
                 ' The size check runs before the write, so a file can pass 1048576 bytes by one
                 ' entry and is only deleted on the next call.
-                filoLog = New FileInfo(strFolder)
+                fileLog = New FileInfo(strLogFile)
                 'Delete the log file  If it is More then 1 meg
-                If filoLog.Exists AndAlso filoLog.Length > 1048576 Then File.Delete(strFolder)
+                If fileLog.Exists AndAlso fileLog.Length > 1048576 Then File.Delete(strLogFile)
 
                 'Log the event
-                Using sw As FileStream = New FileStream(strFolder, FileMode.Append)
+                Using sw As FileStream = New FileStream(strLogFile, FileMode.Append)
                     Using strOut As StreamWriter = New StreamWriter(sw)
                         ' The timestamped text is kept in strEvent because the Finally block
                         ' echoes it to the display.
@@ -54,7 +54,7 @@ Module Logging
         Catch ex As Exception
             If Not DelegateOutput Is Nothing Then DelegateOutput.Invoke(ex.Message)
             If fileOnly = False Then
-                If Not DelegateOutput Is Nothing Then DelegateOutput.Invoke("Error trying to log events: " & strFolder)
+                If Not DelegateOutput Is Nothing Then DelegateOutput.Invoke("Error trying to log events: " & strLogFile)
             End If
         Finally
             If bLockTaken Then
@@ -76,17 +76,17 @@ Module Logging
     ''' Unlike LogEvent, successful entries are never echoed to the display.
     ''' </summary>
     Public Sub LogError(ByVal strError As String, Optional ByVal fileOnly As Boolean = False)
-        Dim filoLog As FileInfo
-        Dim strFolder As String = IO.Directory.GetCurrentDirectory & "\IODbg_Error.txt"
+        Dim fileLog As FileInfo
+        Dim strLogFile As String = IO.Directory.GetCurrentDirectory & "\IODbg_Error.txt"
         Dim bLockTaken = False
         Try
             Monitor.TryEnter(LogSync, 5000, bLockTaken)
             If bLockTaken Then
-                filoLog = New FileInfo(strFolder)
+                fileLog = New FileInfo(strLogFile)
                 'Delete the log file  If it is More then 1 meg
-                If filoLog.Exists AndAlso filoLog.Length > 1048576 Then File.Delete(strFolder)
+                If fileLog.Exists AndAlso fileLog.Length > 1048576 Then File.Delete(strLogFile)
                 'Log the error
-                Using sw As FileStream = New FileStream(strFolder, FileMode.Append)
+                Using sw As FileStream = New FileStream(strLogFile, FileMode.Append)
                     Using strOut As StreamWriter = New StreamWriter(sw)
                         strOut.WriteLine(Now.ToString(dateFormat) & vbTab & strError)
                     End Using
@@ -97,7 +97,7 @@ Module Logging
         Catch ex As Exception
             If Not DelegateOutput Is Nothing Then DelegateOutput.Invoke(ex.Message)
             If fileOnly = False Then
-                If Not DelegateOutput Is Nothing Then DelegateOutput.Invoke("Error trying to log errors: " & strFolder)
+                If Not DelegateOutput Is Nothing Then DelegateOutput.Invoke("Error trying to log errors: " & strLogFile)
             End If
         Finally
             If bLockTaken Then
