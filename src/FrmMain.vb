@@ -73,16 +73,7 @@ Public Class FrmMain
                     ModBusPanels(i).TimeIORead.Dispose()
                 Next
             End If
-            If myApp.Devices.IOBoards.Count > 0 Then
-                For Ix = 1 To myApp.Devices.IOBoards.Count
-                    ' Board numbers run 1 to Count, unlike the 0-based list. A zero return
-                    ' triggers a single ResendLast for that board.
-                    If M_IOBoard.StopVoltage(Ix, 1) = 0 Then
-                        'Resend
-                        M_IOBoard.ResendLast(Ix)
-                    End If
-                Next
-            End If
+            StopVoltage()
 
             'Reset Tab Settings
             ' The focus leaves the pages first: removing the page that holds it moves the focus
@@ -107,13 +98,15 @@ Public Class FrmMain
     End Sub
 
     ''' <summary>
-    ''' Sends the same voltage-off sequence as FormClosing and btnXMLInit, to the boards that are
-    ''' linked, one per panel in IOPanels.
+    ''' The voltage-off sequence of FormClosing and btnXMLInit, sent to the boards that are linked,
+    ''' one per panel in IOPanels.
     ''' </summary>
     Public Sub StopVoltage()
 
         If IOPanels.Count > 0 Then
             For Ix = 1 To IOPanels.Count
+                ' Board numbers run 1 to Count, unlike the 0-based list. A zero return triggers a
+                ' single ResendLast for that board.
                 If M_IOBoard.StopVoltage(Ix, 1) = 0 Then
                     'Resend
                     M_IOBoard.ResendLast(Ix)
